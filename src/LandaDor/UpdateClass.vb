@@ -323,6 +323,12 @@ Public Class UpdateClass
 #End Region
 
 End Class
+
+Public Enum LicenseCheck
+    FileNotAvailable
+    NotLicensedSite
+    LicensedSite
+End Enum
 End Namespace
 
 'Description: This class checks for updates, if the auto update is checked in and is then ran based on the current version and system information.  

@@ -385,8 +385,8 @@ Public Class frmInitialStartup
 
         Try
 
-            ' A missing folder or a locked file raises an exception here, and the catch below logs
-            ' it.
+            ' A locked file raises an exception here, and the catch below logs it.
+            IO.Directory.CreateDirectory(XMLFilePath)
             datadictionary = New XmlTextWriter(XMLFilePath & XMLFile, System.Text.Encoding.UTF8)
             ' Passing True writes standalone="yes" in the XML declaration.
             datadictionary.WriteStartDocument(True)
