@@ -1,9 +1,10 @@
 Namespace AF_OCAS_Rev
+    ''' <summary>OCAS Revenue: list and edit the revenue codes (OCAS_REV).</summary>
     Public Class frmViewOcasRevenue
-        Inherits Form
+        Inherits AF_OCAS_Exp.frmOcasCodes
 
         Public Sub New(authorization As AF_Master.Authorization)
-            Text = "frmViewOcasRevenue"
+            MyBase.New(authorization, "OCAS_REV", "OCRV", "OCAS Revenue")
         End Sub
     End Class
 End Namespace
