@@ -137,7 +137,7 @@ Namespace AF_Master
                     Next
                 End Using
             Catch ex As Exception
-                ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
+                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
                 MsgBox(ex.Message, MsgBoxStyle.Critical, Text)
                 Return False
             End Try

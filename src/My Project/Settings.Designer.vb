@@ -11,7 +11,15 @@ Namespace My
             End Get
         End Property
 
-        ''' <summary>The password of the SQL login named in Datahost.xml.</summary>
+        ''' <summary>The SQL login of cloud mode, where no Datahost.xml names it.</summary>
+        <Global.System.Configuration.ApplicationScopedSetting(), Global.System.Configuration.DefaultSettingValue("")>
+        Public ReadOnly Property SqlUserID() As String
+            Get
+                Return CType(Me("SqlUserID"), String)
+            End Get
+        End Property
+
+        ''' <summary>The password of the SQL login.</summary>
         <Global.System.Configuration.ApplicationScopedSetting(), Global.System.Configuration.DefaultSettingValue("")>
         Public ReadOnly Property SqlPassword() As String
             Get
