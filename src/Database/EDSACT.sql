@@ -387,6 +387,30 @@ CREATE TABLE dbo.TRANSFERS (
     TRX_APPLIEDDATE datetime NOT NULL,
     TRX_TRANSDATE datetime NOT NULL DEFAULT GETDATE())
 GO
+-- Create Deposits gathers receipts into a deposit, whose number goes on them (RCPT_DEPOSIT_NUM). The
+-- OCAS code tables are the codes USER_EXPENSE and USER_REVENUE (update 1.40) give each user.
+CREATE TABLE dbo.DEPOSIT_INFO (
+    DEPO_AUTOINC_KEY int IDENTITY(1,1) PRIMARY KEY,
+    BANK_ACCT_NUM varchar(30) NOT NULL,
+    DEPO_FISYR int NOT NULL,
+    DEPO_NUM varchar(8) NOT NULL,
+    DEPO_APPLIED_DATE datetime NOT NULL,
+    DEPO_AMOUNT decimal(13,2) NOT NULL DEFAULT 0,
+    DEPO_TRANSDATE datetime NOT NULL DEFAULT GETDATE(),
+    CONSTRAINT UQ_DEPOSIT_INFO_0001 UNIQUE (BANK_ACCT_NUM, DEPO_FISYR, DEPO_NUM))
+GO
+CREATE TABLE dbo.OCAS_EXP (
+    OCEX_AUTOINC_KEY int IDENTITY(1,1) PRIMARY KEY,
+    OCEX_CODE char(26) NOT NULL,
+    OCEX_DESCR varchar(100) NOT NULL DEFAULT '',
+    CONSTRAINT UQ_OCAS_EXP_0001 UNIQUE (OCEX_CODE))
+GO
+CREATE TABLE dbo.OCAS_REV (
+    OCRV_AUTOINC_KEY int IDENTITY(1,1) PRIMARY KEY,
+    OCRV_CODE char(26) NOT NULL,
+    OCRV_DESCR varchar(100) NOT NULL DEFAULT '',
+    CONSTRAINT UQ_OCAS_REV_0001 UNIQUE (OCRV_CODE))
+GO
 
 -- First rows. The applied date is today (so the current month); the fiscal year runs July to June
 -- and is named by the year it ends in.
