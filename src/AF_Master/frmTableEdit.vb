@@ -103,7 +103,7 @@ Namespace AF_Master
         End Function
 
         ''' <summary>Writes the new and changed rows; nothing is written when one is not valid.</summary>
-        Protected Function SaveRows() As Boolean
+        Protected Overridable Function SaveRows() As Boolean
             Grid.EndEdit()
             Dim changed As DataRow() = Rows.Rows.Cast(Of DataRow).Where(Function(r) r.RowState = DataRowState.Added OrElse r.RowState = DataRowState.Modified).ToArray()
             For Each r As DataRow In changed
@@ -137,7 +137,7 @@ Namespace AF_Master
                     Next
                 End Using
             Catch ex As Exception
-                ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
+                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
                 MsgBox(ex.Message, MsgBoxStyle.Critical, Text)
                 Return False
             End Try
