@@ -32,6 +32,18 @@ Namespace AF_Accounts
             Return CStr(item).Split(" "c)(0).Split("-"c)
         End Function
 
+        ''' <summary>Runs the action; an error is logged and told, and False returned.</summary>
+        Friend Function Attempt(title As String, mcontrol As String, method As String, action As Action) As Boolean
+            Try
+                action()
+                Return True
+            Catch ex As Exception
+                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, mcontrol, method, ex.Message)
+                MsgBox(ex.Message, MsgBoxStyle.Critical, title)
+                Return False
+            End Try
+        End Function
+
         Friend Function Query(authorization As AF_Master.Authorization, sql As String, ParamArray values() As Object) As DataTable
             Dim table As New DataTable
             Using cn As New SqlConnection(authorization.ConnectionString)

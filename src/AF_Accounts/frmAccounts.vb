@@ -15,12 +15,7 @@ Namespace AF_Accounts
             MyBase.New(authorization)
             InitializeComponent()
             Text = MSGTITLE
-            Try
-                FillBanks(cboBank, authorization)
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            Attempt(MSGTITLE, MCONTROL, "New()", Sub() FillBanks(cboBank, authorization))
         End Sub
 
         ''' <summary>The chosen account's number, or "" while the accounts themselves are listed.</summary>
@@ -32,20 +27,21 @@ Namespace AF_Accounts
 
         ' A bank account lists its accounts.
         Private Sub cboBank_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBank.SelectedIndexChanged
-            FillAccounts(0)
+            Attempt(MSGTITLE, MCONTROL, "cboBank_SelectedIndexChanged()", AddressOf FillAccounts)
         End Sub
 
         Private Sub cboAccount_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAccount.SelectedIndexChanged
-            ShowRows()
+            Attempt(MSGTITLE, MCONTROL, "cboAccount_SelectedIndexChanged()", AddressOf ShowRows)
         End Sub
 
-        Private Sub FillAccounts(selected As Integer)
+        ''' <summary>Offers the bank account's accounts and lists them.</summary>
+        Private Sub FillAccounts()
             cboAccount.Items.Clear()
             cboAccount.Items.Add(ALLACCOUNTS)
             For Each r As DataRow In Query(Authorization, "SELECT AF_ACCT_NUM, AF_ACCT_NAME FROM ACCT_INFO WHERE BANK_ACCT_NUM = @p1 ORDER BY AF_ACCT_NUM", cboBank.Text).Rows
                 cboAccount.Items.Add($"{r(0)} {r(1)}")
             Next
-            cboAccount.SelectedIndex = selected
+            cboAccount.SelectedIndex = 0
         End Sub
 
         ''' <summary>Lists the accounts of the bank account, or the subaccounts of the chosen account.</summary>
@@ -68,12 +64,7 @@ Namespace AF_Accounts
             Defaults(Columns(2)) = "O"
             Defaults(Columns(3)) = 0D
             Defaults(Columns(4)) = 0D
-            Try
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "ShowRows()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            LoadRows()
         End Sub
 
         ''' <summary>Numbers are whole numbers, kept zero-padded as the figures look them up (accounts
@@ -89,7 +80,7 @@ Namespace AF_Accounts
         ''' <summary>A saved account shows in the list of accounts to choose.</summary>
         Protected Overrides Function SaveRows() As Boolean
             If Not MyBase.SaveRows() Then Return False
-            If Account = "" Then FillAccounts(0)
+            If Account = "" Then Attempt(MSGTITLE, MCONTROL, "SaveRows()", AddressOf FillAccounts)
             Return True
         End Function
     End Class

@@ -5,9 +5,8 @@ Namespace AF_Accounts
     ''' and into the target), and lists this year's transfers.
     ''' </summary>
     Public Class frmTransfers
-        Inherits AF_Master.frmTableEdit
+        Inherits frmBankEntries
 
-        Private Const MCONTROL As String = "frmTransfers"
         Private Const MSGTITLE As String = "Transfers"
 
         Public Sub New(authorization As AF_Master.Authorization)
@@ -16,31 +15,11 @@ Namespace AF_Accounts
             Text = MSGTITLE
             TableName = "TRANSFERS"
             KeyColumn = "TRX_AUTOINC_KEY"
-            Columns = {"TRX_APPLIEDDATE", "AF_ACCT_NUM_FROM", "AS_ACCT_NUM_FROM", "AF_ACCT_NUM_TO", "AS_ACCT_NUM_TO", "TRX_AMT"}
-            Captions = {"Date", "From account", "From subaccount", "To account", "To subaccount", "Amount"}
+            Columns = {"TRX_APPLIEDDATE", "AF_ACCT_NUM_FROM", "AS_ACCT_NUM_FROM", "AF_ACCT_NUM_TO", "AS_ACCT_NUM_TO", "TRX_AMT", "TRX_DESCR"}
+            Captions = {"Date", "From account", "From subaccount", "To account", "To subaccount", "Amount", "Description"}
             Filter = "BANK_ACCT_NUM = @p1 AND TRX_FISYR = @p2"
-            Grid.AllowEditing = False
-            btnAdd.Visible = False
-            Try
-                FillBanks(cboBank, authorization)
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
-        End Sub
-
-        ' A bank account offers its open subaccounts on both sides and lists this year's transfers.
-        Private Sub cboBank_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBank.SelectedIndexChanged
-            Try
-                FillSubaccounts(cboFrom, Authorization, cboBank.Text, True)
-                FillSubaccounts(cboTo, Authorization, cboBank.Text, True)
-                FilterValues.Clear()
-                FilterValues.AddRange({cboBank.Text, Authorization.FiscalYear})
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "cboBank_SelectedIndexChanged()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            Subaccounts = {cboFrom, cboTo}
+            Start()
         End Sub
 
         ''' <summary>Writes the transfer entered; a missing side, an amount that is not a number above
@@ -54,23 +33,11 @@ Namespace AF_Accounts
             ElseIf cboFrom.SelectedIndex = cboTo.SelectedIndex Then
                 problem = "The accounts to transfer from and to must not be the same."
             End If
-            If problem <> "" Then
-                MsgBox(problem, MsgBoxStyle.Exclamation, MSGTITLE)
-                Return False
-            End If
+            If Refused(problem) Then Return False
             Dim from As String() = Numbers(cboFrom.SelectedItem), [to] As String() = Numbers(cboTo.SelectedItem)
-            Try
-                Execute(Authorization, "INSERT INTO TRANSFERS (BANK_ACCT_NUM, TRX_FISYR, TRX_APPLIEDDATE, AF_ACCT_NUM_FROM, AS_ACCT_NUM_FROM, " &
-                        "AF_ACCT_NUM_TO, AS_ACCT_NUM_TO, TRX_AMT) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
-                        cboBank.Text, Authorization.FiscalYear, Authorization.AppliedDate, from(0), from(1), [to](0), [to](1), CDec(txtAmount.Text))
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-                Return False
-            End Try
-            txtAmount.Clear()
-            Return True
+            Return Write("INSERT INTO TRANSFERS (BANK_ACCT_NUM, TRX_FISYR, TRX_APPLIEDDATE, AF_ACCT_NUM_FROM, AS_ACCT_NUM_FROM, " &
+                         "AF_ACCT_NUM_TO, AS_ACCT_NUM_TO, TRX_AMT, TRX_DESCR) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
+                         cboBank.Text, Authorization.FiscalYear, Authorization.AppliedDate, from(0), from(1), [to](0), [to](1), CDec(txtAmount.Text), txtDescr.Text.Trim())
         End Function
     End Class
 End Namespace

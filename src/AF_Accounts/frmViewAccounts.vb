@@ -32,44 +32,34 @@ Namespace AF_Accounts
                 cboMonth.Items.Add(MonthName((i + 6) Mod 12 + 1))
             Next
             cboMonth.SelectedIndex = (authorization.AppliedDate.Month + 5) Mod 12
-            Try
-                FillBanks(cboBank, authorization)
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            Attempt(MSGTITLE, MCONTROL, "New()", Sub() FillBanks(cboBank, authorization))
         End Sub
 
         Private Sub cboBank_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBank.SelectedIndexChanged
-            Try
-                FillSubaccounts(cboAccount, Authorization, cboBank.Text, False)
-                If cboAccount.Items.Count > 0 Then cboAccount.SelectedIndex = 0
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "cboBank_SelectedIndexChanged()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            Attempt(MSGTITLE, MCONTROL, "cboBank_SelectedIndexChanged()",
+                    Sub()
+                        FillSubaccounts(cboAccount, Authorization, cboBank.Text, False)
+                        If cboAccount.Items.Count > 0 Then cboAccount.SelectedIndex = 0
+                    End Sub)
         End Sub
 
         ''' <summary>Shows the figures of the subaccount and month chosen.</summary>
         Private Sub ShowFigures(sender As Object, e As EventArgs) Handles cboAccount.SelectedIndexChanged, cboMonth.SelectedIndexChanged
             Figures.Rows.Clear()
-            If cboAccount.SelectedIndex >= 0 Then
-                Try
-                    Dim account As String() = Numbers(cboAccount.SelectedItem)
-                    Dim mtd As New Activity.MTDAccount(Authorization, cboBank.Text, Authorization.FiscalYear, (cboMonth.SelectedIndex + 6) Mod 12 + 1, account(0), account(1))
-                    Dim ytd As New Activity.YTDAccount(Authorization, cboBank.Text, Authorization.FiscalYear, account(0), account(1))
-                    For i As Integer = 0 To FigureNames.Length - 1
-                        Dim month As String = If(FigureNames(i) = "Beg", "BegMonth", FigureNames(i))
-                        Dim year As String = If(FigureNames(i) = "Beg", "BegYear", FigureNames(i))
-                        Figures.Rows.Add(FigureCaptions(i), CallByName(mtd, "Account" & month, CallType.Get), CallByName(ytd, "Account" & year, CallType.Get),
-                                         CallByName(mtd, "Subacct" & month, CallType.Get), CallByName(ytd, "Subacct" & year, CallType.Get))
-                    Next
-                Catch ex As Exception
-                    Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "ShowFigures()", ex.Message)
-                    MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-                End Try
-            End If
+            If cboAccount.SelectedIndex >= 0 Then Attempt(MSGTITLE, MCONTROL, "ShowFigures()", AddressOf AddFigures)
             Grid.DataSource = Figures
+        End Sub
+
+        Private Sub AddFigures()
+            Dim account As String() = Numbers(cboAccount.SelectedItem)
+            Dim mtd As New Activity.MTDAccount(Authorization, cboBank.Text, Authorization.FiscalYear, (cboMonth.SelectedIndex + 6) Mod 12 + 1, account(0), account(1))
+            Dim ytd As New Activity.YTDAccount(Authorization, cboBank.Text, Authorization.FiscalYear, account(0), account(1))
+            For i As Integer = 0 To FigureNames.Length - 1
+                Dim month As String = If(FigureNames(i) = "Beg", "BegMonth", FigureNames(i))
+                Dim year As String = If(FigureNames(i) = "Beg", "BegYear", FigureNames(i))
+                Figures.Rows.Add(FigureCaptions(i), CallByName(mtd, "Account" & month, CallType.Get), CallByName(ytd, "Account" & year, CallType.Get),
+                                 CallByName(mtd, "Subacct" & month, CallType.Get), CallByName(ytd, "Subacct" & year, CallType.Get))
+            Next
         End Sub
 
         Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click

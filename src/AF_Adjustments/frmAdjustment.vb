@@ -5,9 +5,8 @@ Namespace AF_Adjustments
     ''' year, and this year's adjustments listed.
     ''' </summary>
     Public Class frmAdjustment
-        Inherits AF_Master.frmTableEdit
+        Inherits AF_Accounts.frmBankEntries
 
-        Private Const MCONTROL As String = "frmAdjustment"
         Private Const MSGTITLE As String = "Record Adjustments"
         ''' <summary>The figures subtract bank charges and add the other types as stored, so NSF and
         ''' expense adjustments are stored negative to lower the balance as charges do.</summary>
@@ -22,61 +21,24 @@ Namespace AF_Adjustments
             Columns = {"TRAN_APPLIED_DATE", "TRAN_TYPE", "AF_ACCT_NUM", "AS_ACCT_NUM", "TRAN_AMT", "TRAN_DESCR"}
             Captions = {"Date", "Type", "Account", "Subaccount", "Amount", "Description"}
             Filter = "BANK_ACCT_NUM = @p1 AND TRAN_FISYR = @p2 AND TRAN_TYPE IN ('B', 'I', 'N', 'E', 'R')"
-            Grid.AllowEditing = False
-            btnAdd.Visible = False
+            Subaccounts = {cboAccount}
             cboType.SelectedIndex = 0
-            Try
-                AF_Accounts.FillBanks(cboBank, authorization)
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
-        End Sub
-
-        ' A bank account offers its open subaccounts and lists this year's adjustments.
-        Private Sub cboBank_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBank.SelectedIndexChanged
-            Try
-                AF_Accounts.FillSubaccounts(cboAccount, Authorization, cboBank.Text, True)
-                FilterValues.Clear()
-                FilterValues.AddRange({cboBank.Text, Authorization.FiscalYear})
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "cboBank_SelectedIndexChanged()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            Start()
         End Sub
 
         ''' <summary>Writes the adjustment entered; a missing account or an amount that is not a
         ''' number other than zero is told and nothing is written.</summary>
         Protected Overrides Function SaveRows() As Boolean
-            Dim problem As String = ""
-            If cboAccount.SelectedIndex < 0 Then
-                problem = "Choose the account to adjust."
-            ElseIf Not IsNumeric(txtAmount.Text) OrElse CDec(txtAmount.Text) = 0 Then
-                problem = "The amount must be a number other than zero."
-            End If
-            If problem <> "" Then
-                MsgBox(problem, MsgBoxStyle.Exclamation, MSGTITLE)
-                Return False
-            End If
+            If Refused(If(cboAccount.SelectedIndex < 0, "Choose the account to adjust.",
+                       If(Not IsNumeric(txtAmount.Text) OrElse CDec(txtAmount.Text) = 0, "The amount must be a number other than zero.", ""))) Then Return False
             Dim type As String = CStr(cboType.SelectedItem).Substring(0, 1)
             Dim amount As Decimal = If(LOWERING.Contains(type), -1, 1) * CDec(txtAmount.Text)
             ' The figures leave out expense and revenue rows without a description.
             Dim descr As String = If(txtDescr.Text.Trim() = "", CStr(cboType.SelectedItem).Substring(2), txtDescr.Text.Trim())
             Dim account As String() = AF_Accounts.Numbers(cboAccount.SelectedItem)
-            Try
-                AF_Accounts.Execute(Authorization, "INSERT INTO TRANSACTIONS (BANK_ACCT_NUM, TRAN_FISYR, TRAN_APPLIED_DATE, TRAN_TYPE, " &
-                        "AF_ACCT_NUM, AS_ACCT_NUM, TRAN_AMT, TRAN_DESCR) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
-                        cboBank.Text, Authorization.FiscalYear, Authorization.AppliedDate, type, account(0), account(1), amount, descr)
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-                Return False
-            End Try
-            txtAmount.Clear()
-            txtDescr.Clear()
-            Return True
+            Return Write("INSERT INTO TRANSACTIONS (BANK_ACCT_NUM, TRAN_FISYR, TRAN_APPLIED_DATE, TRAN_TYPE, AF_ACCT_NUM, AS_ACCT_NUM, " &
+                         "TRAN_AMT, TRAN_DESCR) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
+                         cboBank.Text, Authorization.FiscalYear, Authorization.AppliedDate, type, account(0), account(1), amount, descr)
         End Function
     End Class
 End Namespace

@@ -19,12 +19,7 @@ Namespace AF_Banks
             Required = {"BANK_ACCT_NUM", "BANK_NAME", "BANK_BEG_BALANCE", "BANK_CUR_BALANCE"}
             Defaults("BANK_BEG_BALANCE") = 0D
             Defaults("BANK_CUR_BALANCE") = 0D
-            Try
-                LoadRows()
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            AF_Accounts.Attempt(MSGTITLE, MCONTROL, "New()", AddressOf LoadRows)
         End Sub
     End Class
 End Namespace

@@ -18,16 +18,14 @@ Namespace AF_Banks
             For Each caption As String In {"Beginning", "Receipts", "Checks", "Adjustments", "Outstanding", "Ending"}
                 Summary.Columns.Add(caption, GetType(Decimal))
             Next
-            Try
-                For Each bank As DataRow In AF_Accounts.Query(authorization, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
-                    Dim m As New Activity.MTDSummary(authorization, CStr(bank(0)), authorization.FiscalYear, month)
-                    Summary.Rows.Add(bank(0), m.AccountBegMonthBalance, m.ReceiptsIssuedBalance, m.ChecksIssuedBalance,
-                                     m.AdjustTotalBalance, m.ChecksOutstanding, m.EndingBalance)
-                Next
-            Catch ex As Exception
-                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "New()", ex.Message)
-                MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)
-            End Try
+            AF_Accounts.Attempt(MSGTITLE, MCONTROL, "New()",
+                Sub()
+                    For Each bank As DataRow In AF_Accounts.Query(authorization, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
+                        Dim m As New Activity.MTDSummary(authorization, CStr(bank(0)), authorization.FiscalYear, month)
+                        Summary.Rows.Add(bank(0), m.AccountBegMonthBalance, m.ReceiptsIssuedBalance, m.ChecksIssuedBalance,
+                                         m.AdjustTotalBalance, m.ChecksOutstanding, m.EndingBalance)
+                    Next
+                End Sub)
             Grid.DataSource = Summary
         End Sub
 
