@@ -5,13 +5,18 @@ Public Class AccountsTests
         cbo.SelectedIndex = cbo.Items.Cast(Of Object).ToList().FindIndex(Function(i) CStr(i).StartsWith(text))
     End Sub
 
-    ''' <summary>The figure's row of New Account Information for the subaccount (its list position).</summary>
-    Private Shared Function Figure(auth As AF_Master.Authorization, subaccount As Integer, caption As String) As DataRow
+    ''' <summary>A figure of New Account Information for the subaccount (its place in the list):
+    ''' account month, account year, subaccount month, subaccount year.</summary>
+    Private Shared Function Figure(auth As AF_Master.Authorization, subaccount As Integer, caption As String) As Decimal()
         Using frm As New AF_Accounts.frmViewAccounts(auth)
             frm.Show()
             frm.cboAccount.SelectedIndex = subaccount
-            Return frm.Figures.Rows.Cast(Of DataRow).Single(Function(r) CStr(r(0)) = caption)
+            Return frm.Figures.Rows.Cast(Of DataRow).Single(Function(r) CStr(r(0)) = caption).ItemArray.Skip(1).Select(Function(v) CDec(v)).ToArray()
         End Using
+    End Function
+
+    Private Shared Function Change(before As Decimal(), after As Decimal()) As Decimal()
+        Return after.Zip(before, Function(a, b) a - b).ToArray()
     End Function
 
     Private Shared Function Transfer(auth As AF_Master.Authorization, from As Integer, [to] As Integer, amount As String) As List(Of String)
@@ -24,19 +29,26 @@ Public Class AccountsTests
         End Using
     End Function
 
+    Private Shared Function Custodian(auth As AF_Master.Authorization) As Decimal()
+        Using frm As New AF_Banks.frmBankLook(auth)
+            Return frm.Summary.Rows(0).ItemArray.Skip(1).Select(Function(v) CDec(v)).ToArray()
+        End Using
+    End Function
+
     <Fact>
     Public Sub AddedAccountAndSubaccountAreListed()
-        Using frm As New AF_Accounts.frmAccounts(SignIn("T_ACCT1"))
+        Using frm As New AF_Accounts.frmAccounts(SignIn("T_ACCT"))
             frm.Show()
+            Dim number As Integer = frm.cboAccount.Items.Count + 10
             frm.btnAdd.PerformClick()
-            frm.Grid.SetData(frm.Grid.Rows.Count - 1, 1, "7")
+            frm.Grid.SetData(frm.Grid.Rows.Count - 1, 1, CStr(number))
             frm.Grid.SetData(frm.Grid.Rows.Count - 1, 2, "Field trips")
-            Assert.Contains("Saved.", Answer(Sub() frm.btnSave.PerformClick()))
-            Pick(frm.cboAccount, "0007 Field trips")
+            Assert.Equal({"Saved."}, Answer(Sub() frm.btnSave.PerformClick()))
+            Pick(frm.cboAccount, $"{number:D4} Field trips")
             frm.btnAdd.PerformClick()
-            frm.Grid.SetData(frm.Grid.Rows.Count - 1, 1, "1")
-            frm.Grid.SetData(frm.Grid.Rows.Count - 1, 2, "Buses")
-            Assert.Contains("Saved.", Answer(Sub() frm.btnSave.PerformClick()))
+            frm.Grid.SetData(1, 1, "1")
+            frm.Grid.SetData(1, 2, "Buses")
+            Assert.Equal({"Saved."}, Answer(Sub() frm.btnSave.PerformClick()))
             Assert.Equal(2, frm.Grid.Rows.Count)
             Assert.Equal({"001", "Buses", "O"}, {1, 2, 3}.Select(Function(c) CStr(frm.Grid.GetData(1, c))))
         End Using
@@ -44,52 +56,52 @@ Public Class AccountsTests
 
     <Fact>
     Public Sub TransferShowsOutOfOneSubaccountAndIntoTheOther()
-        Dim auth As AF_Master.Authorization = SignIn("T_ACCT2")
-        Assert.Empty(Transfer(auth, 0, 1, "25.00"))
-        Assert.Equal({25D, 25D}, {Figure(auth, 0, "Transfers out")(3), Figure(auth, 0, "Transfers out")(4)})
-        Assert.Equal({25D, 25D}, {Figure(auth, 1, "Transfers in")(3), Figure(auth, 1, "Transfers in")(4)})
-        Assert.Equal(0D, Figure(auth, 1, "Transfers out")(3))
+        Dim auth As AF_Master.Authorization = SignIn("T_ACCT")
+        Dim out As Decimal() = Figure(auth, 0, "Transfers out"), [in] As Decimal() = Figure(auth, 1, "Transfers in")
+        Assert.Equal({"Saved."}, Transfer(auth, 0, 1, "25.00"))
+        Assert.Equal({25D, 25D, 25D, 25D}, Change(out, Figure(auth, 0, "Transfers out")))
+        Assert.Equal({25D, 25D, 25D, 25D}, Change([in], Figure(auth, 1, "Transfers in")))
     End Sub
 
     <Fact>
     Public Sub BankChargeShowsInTheCustodianScreen()
-        Dim auth As AF_Master.Authorization = SignIn("T_ACCT3")
-        Dim before As DataRow = New AF_Banks.frmBankLook(auth).Summary.Rows(0)
+        Dim auth As AF_Master.Authorization = SignIn("T_ACCT")
+        Dim before As Decimal() = Custodian(auth)
         Using frm As New AF_Adjustments.frmAdjustment(auth)
             frm.Show()
             Pick(frm.cboType, "B")
             frm.cboAccount.SelectedIndex = 0
             frm.txtAmount.Text = "12.50"
-            Assert.Empty(Answer(Sub() frm.btnSave.PerformClick()))
-            Assert.Equal(12.5D, CDec(frm.Grid.GetData(frm.Grid.Rows.Count - 1, 5)))
+            Assert.Equal({"Saved."}, Answer(Sub() frm.btnSave.PerformClick()))
+            Assert.Equal("12.50", frm.Grid.GetData(frm.Grid.Rows.Count - 1, 5))
         End Using
-        Dim after As DataRow = New AF_Banks.frmBankLook(auth).Summary.Rows(0)
-        Assert.Equal(-12.5D, after("Adjustments") - before("Adjustments"))
-        Assert.Equal(-12.5D, after("Ending") - before("Ending"))
+        ' beginning, receipts, checks, adjustments, outstanding, ending
+        Assert.Equal({0D, 0D, 0D, -12.5D, 0D, -12.5D}, Change(before, Custodian(auth)))
     End Sub
 
     <Fact>
     Public Sub EmptyAmountOrTheSameAccountOnBothSidesIsRefused()
-        Dim auth As AF_Master.Authorization = SignIn("T_ACCT4")
-        Assert.Contains("number greater than zero", Transfer(auth, 0, 1, "")(0))
-        Assert.Contains("must not be the same", Transfer(auth, 1, 1, "5")(0))
-        Assert.Equal(0D, Figure(auth, 1, "Transfers in")(4))
+        Dim auth As AF_Master.Authorization = SignIn("T_ACCT")
+        Dim before As Decimal() = Figure(auth, 1, "Transfers in")
+        Assert.Equal({"The amount must be a number greater than zero."}, Transfer(auth, 0, 1, ""))
+        Assert.Equal({"The accounts to transfer from and to must not be the same."}, Transfer(auth, 1, 1, "5"))
+        Assert.Equal(before, Figure(auth, 1, "Transfers in"))
     End Sub
 
     <Fact>
-    Public Sub ExpenseAndNsfAdjustmentsLowerTheBalanceAsChargesDo()
-        Dim auth As AF_Master.Authorization = SignIn("T_ACCT4")
-        Dim before As Decimal = Figure(auth, 0, "Ending balance")(3)
+    Public Sub ExpenseAndNsfAdjustmentsLowerTheBalanceAndRevenueRaisesIt()
+        Dim auth As AF_Master.Authorization = SignIn("T_ACCT")
+        Dim before As Decimal() = Figure(auth, 0, "Ending balance")
         Using frm As New AF_Adjustments.frmAdjustment(auth)
             frm.Show()
             frm.cboAccount.SelectedIndex = 0
             For Each type As String In {"E", "N", "R"}
                 Pick(frm.cboType, type)
                 frm.txtAmount.Text = "10"
-                Assert.Empty(Answer(Sub() frm.btnSave.PerformClick()))
+                Assert.Equal({"Saved."}, Answer(Sub() frm.btnSave.PerformClick()))
             Next
         End Using
-        Assert.Equal(before - 10D, Figure(auth, 0, "Ending balance")(3))
+        Assert.Equal({-10D, -10D, -10D, -10D}, Change(before, Figure(auth, 0, "Ending balance")))
     End Sub
 
 End Class
