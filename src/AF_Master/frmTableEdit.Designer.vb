@@ -35,9 +35,9 @@ Namespace AF_Master
 
         Protected Friend WithEvents Grid As C1.Win.C1FlexGrid.C1FlexGrid
         Protected Friend WithEvents pnlTop As System.Windows.Forms.FlowLayoutPanel
-        Protected Friend WithEvents pnlButtons As System.Windows.Forms.FlowLayoutPanel
+        Protected WithEvents pnlButtons As System.Windows.Forms.FlowLayoutPanel
         Protected Friend WithEvents btnAdd As System.Windows.Forms.Button
         Protected Friend WithEvents btnSave As System.Windows.Forms.Button
-        Protected Friend WithEvents btnClose As System.Windows.Forms.Button
+        Protected WithEvents btnClose As System.Windows.Forms.Button
     End Class
 End Namespace

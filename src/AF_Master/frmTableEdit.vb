@@ -24,7 +24,7 @@ Namespace AF_Master
         Protected ReadOnly Defaults As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Protected Required As String() = {}
         ''' <summary>The rows shown, every column as text; the database types are in ColumnTypes.</summary>
-        Protected Rows As DataTable
+        Protected Friend Rows As DataTable
         Protected ReadOnly ColumnTypes As New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
 
         Protected Sub New()
