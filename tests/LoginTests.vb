@@ -3,10 +3,11 @@ Imports AF_Master
 
 Public Class LoginTests
 
-    Private Const Catalog As String = "T_LOGIN"
+    Private Shared ReadOnly Catalog As String = SignIn("T_LOGIN").Catalog
+    Private Shared ReadOnly ConnectionString As String = SignIn(Catalog).ConnectionString
 
     Private Shared Sub Execute(sql As String, ParamArray values As Object())
-        Using cn As New SqlConnection(SignIn(Catalog).ConnectionString), cmd As New SqlCommand(sql, cn)
+        Using cn As New SqlConnection(ConnectionString), cmd As New SqlCommand(sql, cn)
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & (i + 1), values(i))
             Next
@@ -25,7 +26,6 @@ Public Class LoginTests
 
     <Fact>
     Public Sub LocalModeSignsInWithTheServerOfDatahostXml()
-        SignIn(Catalog)
         Dim folder As String = Path.Combine(Application.StartupPath, "{1561507200}")
         Directory.CreateDirectory(folder)
         Call New XElement("Configuration", New XElement("LocalHost",
