@@ -277,7 +277,7 @@ Public Module Main
                 ' The updater must run before login connects to the database. Wait is False, so
                 ' the timeout is not used and Main exits right after starting it. The argument is
                 ' passed exactly as written.
-                Interaction.Shell(ApplicationDir & "AF_ClientUpdate.exe goeiemore", AppWinStyle.NormalFocus, False, 10)
+                Interaction.Shell(IO.Path.Combine(Application.StartupPath, "AF_ClientUpdate.exe") & " goeiemore", AppWinStyle.NormalFocus, False, 10)
                 WriteLogEntry(My.Resources.MainModule, MCONTROL, "Main()", "Main is now terminating")
                 Application.Exit()
                 Exit Sub
@@ -410,9 +410,9 @@ Public Module Main
     ''' <returns>True if an update is available otherwise false</returns>
     Private Function UpdateAvailable() As Boolean
 
-        If My.Computer.FileSystem.FileExists(AssembliesDir & "*.cmp") Then
+        If IO.Directory.GetFiles(AssembliesDir, "*.cmp").Length > 0 Then
             Return True
-        ElseIf My.Computer.FileSystem.FileExists(ApplicationDir & "*.cmp") Then
+        ElseIf IO.Directory.GetFiles(ApplicationDir, "*.cmp").Length > 0 Then
             Return True
         Else
             Return False

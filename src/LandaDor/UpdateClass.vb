@@ -73,8 +73,8 @@ Public Class UpdateClass
 
         Get
             Dim currentPath As String = Application.StartupPath
-            If Not currentPath.EndsWith("\") Then
-                currentPath = currentPath & "\"
+            If Not currentPath.EndsWith(Path.DirectorySeparatorChar) Then
+                currentPath = currentPath & Path.DirectorySeparatorChar
             End If
 
             Return Path.Combine(currentPath, "UpdateClient.exe")

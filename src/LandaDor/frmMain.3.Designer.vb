@@ -763,7 +763,7 @@ Partial Class frmMain
         '
         'AboutToolStripMenuItem
         '
-        Me.AboutToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutActivityFundToolStripMenuItem})
+        Me.AboutToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutActivityFundToolStripMenuItem, New ToolStripMenuItem("Update History", Nothing, AddressOf mnuAboutUpdateHistory_Click), New ToolStripMenuItem("Assembly Versions", Nothing, AddressOf AssemblyVersionsToolStripMenuItem_Click), New ToolStripMenuItem("Reflection", Nothing, AddressOf mnuReflection_Click)})
         Me.AboutToolStripMenuItem.Name = "AboutToolStripMenuItem"
         Me.AboutToolStripMenuItem.Size = New System.Drawing.Size(64, 25)
         Me.AboutToolStripMenuItem.Text = "About"

@@ -402,7 +402,7 @@ Partial Friend Class frmMain
     Private Sub RestoreDatabaseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RestoreDatabaseToolStripMenuItem.Click
         Dim cmd As String
 
-        cmd = ApplicationDir & "CYBELIO Server Client.exe"
+        cmd = """" & Path.Combine(Application.StartupPath, "CYBELIO Server Client.exe") & """"
 
         ' The arguments start with a space because they are appended straight after the executable
         ' path.
