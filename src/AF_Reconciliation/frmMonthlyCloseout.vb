@@ -1,11 +1,10 @@
 Namespace AF_Reconciliation
+    ''' <summary>Monthly Close-Out: closes the applied month (see frmCloseout).</summary>
     Public Class frmMonthlyCloseout
-        Inherits Form
+        Inherits frmCloseout
 
         Public Sub New(authorization As AF_Master.Authorization)
-            Text = "frmMonthlyCloseout"
+            MyBase.New(authorization, False)
         End Sub
-
-        Public ReadOnly Property HasClosedOut As Boolean
     End Class
 End Namespace

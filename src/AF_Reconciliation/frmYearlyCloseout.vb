@@ -1,11 +1,10 @@
 Namespace AF_Reconciliation
+    ''' <summary>Yearly Close-Out, on 30 June: closes the fiscal year (see frmCloseout).</summary>
     Public Class frmYearlyCloseout
-        Inherits Form
+        Inherits frmCloseout
 
         Public Sub New(authorization As AF_Master.Authorization)
-            Text = "frmYearlyCloseout"
+            MyBase.New(authorization, True)
         End Sub
-
-        Public ReadOnly Property HasClosedOut As Boolean
     End Class
 End Namespace
