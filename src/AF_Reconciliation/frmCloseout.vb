@@ -82,8 +82,13 @@ Namespace AF_Reconciliation
             Dim fy As Integer = Authorization.FiscalYear
             Dim d As Date = Authorization.AppliedDate
             Dim writes As New List(Of Object())
-            ' A month already stored (June, when the Yearly Close-Out follows its monthly one) is not stored again.
-            If CInt(Query("SELECT COUNT(*) FROM BANK_HISTORY WHERE BHST_FISYR = @p1 AND BHST_CURRENT_MONTH = @p2", fy, d.Month).Rows(0)(0)) = 0 Then
+            Dim nextDate As Date = New Date(d.Year, d.Month, 1).AddMonths(1)
+            If Yearly Then
+                ' June's monthly close stored June and carried the year-end balances into the beginning-month ones.
+                writes.Add({"UPDATE ACCT_INFO SET AF_BEG_YEAR_BALANCE = AF_BEG_MONTH_BALANCE"})
+                writes.Add({"UPDATE ACCT_SUB SET AS_BEG_YEAR_BALANCE = AS_BEG_MONTH_BALANCE"})
+            Else
+                If d.Month = 6 Then nextDate = New Date(d.Year, 6, 30)
                 For Each bank As String In Banks()
                     Dim s As New Activity.MTDSummary(Authorization, bank, fy, d.Month)
                     writes.Add({"INSERT INTO BANK_HISTORY (BANK_ACCT_NUM, BHST_FISYR, BHST_CURRENT_MONTH, BHST_BEG_BALANCE, BHST_CUR_BALANCE) VALUES (@p1, @p2, @p3, @p4, @p5)",
@@ -105,14 +110,6 @@ Namespace AF_Reconciliation
                     Next
                     writes.Add({"UPDATE ACCT_INFO SET AF_BEG_MONTH_BALANCE = @p1 WHERE BANK_ACCT_NUM = @p2 AND AF_ACCT_NUM = @p3", m.AccountEndingBalance, bank, af})
                 Next
-            End If
-            Dim nextDate As Date = New Date(d.Year, d.Month, 1).AddMonths(1)
-            If Yearly Then
-                ' The June close carried the year-end balances into the beginning-month ones.
-                writes.Add({"UPDATE ACCT_INFO SET AF_BEG_YEAR_BALANCE = AF_BEG_MONTH_BALANCE"})
-                writes.Add({"UPDATE ACCT_SUB SET AS_BEG_YEAR_BALANCE = AS_BEG_MONTH_BALANCE"})
-            ElseIf d.Month = 6 Then
-                nextDate = New Date(d.Year, 6, 30)
             End If
             writes.Add({"UPDATE CURRENT_VALUES SET CVAL_CURDATE = @p1, CVAL_FISYR = @p2", nextDate, If(nextDate.Month >= 7, nextDate.Year + 1, nextDate.Year)})
             Using cn As New SqlConnection(Authorization.ConnectionString)

@@ -34,10 +34,10 @@ Namespace AF_Reporting
                 Next
                 ' Fiscal order: July first.
                 cboMonth.Items.AddRange(Enumerable.Range(0, 12).Select(Function(i) CultureInfo.InvariantCulture.DateTimeFormat.GetMonthName((i + 6) Mod 12 + 1)).ToArray())
-                Dim shown As Date = authorization.AppliedDate
+                Dim shown As Date = authorization.AppliedDate, saved As Date
                 Using config As New UserConfiguration(authorization, authorization.Privilege.UserKey, UserConfiguration.AFAssembly.REPORTING)
                     cboBank.SelectedItem = config.GetSetting(UserConfiguration.Name.Bankaccount)
-                    Date.TryParseExact(config.GetSetting(UserConfiguration.Name.UseDate), "yyyy-MM-dd", CultureInfo.InvariantCulture, DateTimeStyles.None, shown)
+                    If Date.TryParseExact(config.GetSetting(UserConfiguration.Name.UseDate), "yyyy-MM-dd", CultureInfo.InvariantCulture, DateTimeStyles.None, saved) Then shown = saved
                 End Using
                 If cboBank.SelectedIndex < 0 AndAlso cboBank.Items.Count > 0 Then cboBank.SelectedIndex = 0
                 cboYear.SelectedItem = If(shown.Month >= 7, shown.Year + 1, shown.Year)
