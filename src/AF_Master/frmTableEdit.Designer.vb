@@ -34,7 +34,7 @@ Namespace AF_Master
         End Sub
 
         Protected Friend WithEvents Grid As C1.Win.C1FlexGrid.C1FlexGrid
-        Protected WithEvents pnlTop As System.Windows.Forms.FlowLayoutPanel
+        Protected Friend WithEvents pnlTop As System.Windows.Forms.FlowLayoutPanel
         Protected WithEvents pnlButtons As System.Windows.Forms.FlowLayoutPanel
         Protected Friend WithEvents btnAdd As System.Windows.Forms.Button
         Protected Friend WithEvents btnSave As System.Windows.Forms.Button
