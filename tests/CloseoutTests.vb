@@ -66,7 +66,7 @@ Public Class CloseoutTests
                "VALUES ('1000000001', 2027, '0001', '001', 'R', 25, 'Donation', @p1)", #3/10/2027#)
         Using report As New AF_Reporting.frmMain(auth)
             report.Show()
-            Assert.Contains("Example School", report.lblSchool.Text)
+            Assert.StartsWith(CStr(Scalar(auth, "SELECT SCHI_NAME FROM SCHOOL_INFO")), report.lblSchool.Text)
             Assert.Equal("1000000001", report.cboBank.SelectedItem)
             Assert.Equal("March", report.cboMonth.SelectedItem)
             Assert.Equal("Ending balance", report.Grid.GetData(11, 0))
