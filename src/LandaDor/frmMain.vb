@@ -115,11 +115,11 @@ Partial Friend Class frmMain
 			' set it, the field default of 0 is passed.
 			UserAccountSw = GetUserAccountSw(UserKey)
 
-			'Check for new version of database.
-			UpdateSystem()
-
             'Check for proceses that end abnormally
             CheckForProcesses()
+
+			' Runs after the updates: it writes USER_INFO.USER_EXPENSE_SW, which update 1.40 adds.
+			UpdateSystem()
 
             'Get user permissions for each menu item
             GetPermissions()
