@@ -70,10 +70,10 @@ Public Class CloseoutTests
             Assert.Equal("1000000001", report.cboBank.SelectedItem)
             Assert.Equal("March", report.cboMonth.SelectedItem)
             Assert.Equal("Ending balance", report.Grid.GetData(11, 0))
-            Assert.Equal(1525D, report.Grid.GetData(11, 1))
+            Assert.Equal(1525D, CDec(report.Grid.GetData(11, 1)))
             report.cboMonth.SelectedItem = "February"
             report.btnShow.PerformClick()
-            Assert.Equal(1500D, report.Grid.GetData(11, 1))
+            Assert.Equal(1500D, CDec(report.Grid.GetData(11, 1)))
         End Using
         Using report As New AF_Reporting.frmMain(auth)
             Assert.Equal("February", report.cboMonth.SelectedItem)
@@ -103,8 +103,8 @@ Public Class CloseoutTests
     Public Sub MonthlyCloseOutConfirmedMovesTheAppliedMonthOn()
         Dim auth As Authorization = SignInOn("T_CLOSE", #12/15/2026#)
         Using form As New AF_Reconciliation.frmMonthlyCloseout(auth)
-            CloseOut(form, DialogResult.Yes)
-            Assert.True(form.HasClosedOut)
+            Dim said As List(Of String) = CloseOut(form, DialogResult.Yes)
+            Assert.True(form.HasClosedOut, String.Join(" | ", said))
         End Using
         Assert.Equal(#1/1/2027#, SignIn("T_CLOSE").AppliedDate)
     End Sub
@@ -158,8 +158,8 @@ Public Class CloseoutTests
         auth = SignIn("T_CLOSE")
         Assert.Equal(#6/30/2027#, auth.AppliedDate)
         Using form As New AF_Reconciliation.frmYearlyCloseout(auth)
-            CloseOut(form, DialogResult.Yes)
-            Assert.True(form.HasClosedOut)
+            Dim said As List(Of String) = CloseOut(form, DialogResult.Yes)
+            Assert.True(form.HasClosedOut, String.Join(" | ", said))
         End Using
         auth = SignIn("T_CLOSE")
         Assert.Equal(#7/1/2027#, auth.AppliedDate)
