@@ -159,7 +159,7 @@ Friend Class Session
         Try
             If Not user.Equals(Program.Setting("login"), StringComparison.OrdinalIgnoreCase) OrElse
                Encoding.Unicode.GetString(pwd) <> Program.Setting("password") Then
-                Console.WriteLine(Now.ToString("s") & " login failed for '" & user & "'")
+                Console.WriteLine(Now.ToString("s") & " login failed for '" & user & "' from " & field(48) & " on " & field(36))
                 w.Message(&HAA, 18456, 14, "Login failed for user '" & user & "'.")
                 w.Done(&HFD, 2, 0, 0)
                 Send(w.Buf.ToArray())
@@ -418,7 +418,8 @@ Friend Class Session
     End Class
 
     ' Writes COLMETADATA and the rows; gives the row count.
-    Private Function WriteResult(r As NpgsqlDataReader, w As TdsWriter) As Long
+    Private Function WriteResult(r As NpgsqlDataReader, out As TdsWriter) As Long
+        Dim w As New TdsWriter()
         Dim n = r.FieldCount
         Dim rows As New List(Of Object())
         While r.Read()
@@ -450,6 +451,7 @@ Friend Class Session
                 WriteValue(w, cols(i), row(i))
             Next
         Next
+        out.Bytes(w.Buf.ToArray())
         Return rows.Count
     End Function
 
@@ -524,12 +526,12 @@ Friend Class Session
                 Dim days = (d.Date - New DateTime(1900, 1, 1)).Days
                 Dim ticks = CLng(Math.Round((d - d.Date).Ticks / 10000D * 3D / 10D))
                 If ticks >= 25920000 Then days += 1 : ticks = 0
-                w.U8(8) : w.I32(days) : w.I32(CInt(CUInt(ticks)))
+                w.U8(8) : w.I32(days) : w.I32(CInt(ticks))
             Case Kind.Dec
                 If isNull Then w.U8(0) : Return
                 Dim d = Math.Round(CDec(v), c.Scale, MidpointRounding.AwayFromZero)
                 Dim bits = Decimal.GetBits(d)
-                Dim mag = (New Numerics.BigInteger(CUInt(bits(2))) << 64) + (New Numerics.BigInteger(CUInt(bits(1))) << 32) + New Numerics.BigInteger(CUInt(bits(0)))
+                Dim mag = (New Numerics.BigInteger(bits(2) And &HFFFFFFFFL) << 64) + (New Numerics.BigInteger(bits(1) And &HFFFFFFFFL) << 32) + New Numerics.BigInteger(bits(0) And &HFFFFFFFFL)
                 mag *= Numerics.BigInteger.Pow(10, c.Scale - ((bits(3) >> 16) And &HFF))
                 Dim raw = mag.ToByteArray()
                 Dim out(c.Size - 2) As Byte

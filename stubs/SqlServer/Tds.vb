@@ -235,14 +235,14 @@ Friend Class TdsReader
     Private Function DateTimeValue(n As Integer) As DateTime
         If n = 4 Then Return New DateTime(1900, 1, 1).AddDays(U16()).AddMinutes(U16())
         Dim days = I32()
-        Dim ticks = CLng(CUInt(I32()))
+        Dim ticks = I32() And &HFFFFFFFFL
         Return New DateTime(1900, 1, 1).AddDays(days).AddMilliseconds(Math.Round(ticks * 10 / 3.0))
     End Function
 
     Private Function MoneyValue(n As Integer) As Decimal
         If n = 4 Then Return CDec(I32()) / 10000D
         Dim hi = CLng(I32())
-        Dim lo = CLng(CUInt(I32()))
+        Dim lo = I32() And &HFFFFFFFFL
         Return CDec((hi << 32) Or lo) / 10000D
     End Function
 End Class
