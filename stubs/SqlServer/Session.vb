@@ -277,6 +277,7 @@ Friend Class Session
         Using c As New NpgsqlCommand(sql, pg)
             c.ExecuteNonQuery()
         End Using
+        pg.ReloadTypes() ' the helpers add types (citext) that Npgsql must know in every later session
     End Sub
 
     Private Sub UseCatalog(name As String, w As TdsWriter)
