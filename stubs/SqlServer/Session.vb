@@ -64,13 +64,13 @@ Friend Class Session
         Return True
     End Function
 
-    Private Sub Send(payload As Byte(), Optional type As Integer = 4)
+    Private Sub Send(payload As Byte())
         Dim room = packetSize - 8
         Dim pos = 0, id = 1
         Do
             Dim n = Math.Min(room, payload.Length - pos)
             Dim p(n + 7) As Byte
-            p(0) = CByte(type)
+            p(0) = 4
             p(1) = CByte(If(pos + n >= payload.Length, 1, 0))
             p(2) = CByte((n + 8) >> 8) : p(3) = CByte((n + 8) And &HFF)
             p(4) = CByte(spid >> 8) : p(5) = CByte(spid And &HFF)
@@ -177,8 +177,8 @@ Friend Class Session
             Send(w.Buf.ToArray())
             Return False
         End Try
-        packetSize = Math.Max(512, Math.Min(32767, BitConverter.ToInt32(d, 8)))
-        If packetSize = 0 Then packetSize = 4096
+        Dim asked = BitConverter.ToInt32(d, 8)
+        packetSize = If(asked = 0, 4096, Math.Max(512, Math.Min(32767, asked)))
         w.EnvChange(1, catalog, "master")
         w.Message(&HAB, 5701, 0, "Changed database context to '" & catalog & "'.")
         w.EnvChangeBytes(7, Collation, {})
