@@ -17,7 +17,8 @@ Namespace AF_Accounts
 
         Public Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
-            pnlTop.Controls.AddRange({New Label With {.Text = "Bank account", .AutoSize = True}, cboBank})
+            pnlTop.Controls.AddRange({Caption("Bank account"), cboBank})
+            pnlTop.SetFlowBreak(cboBank, True)
             Grid.AllowEditing = False
             btnAdd.Visible = False
         End Sub
@@ -25,8 +26,7 @@ Namespace AF_Accounts
         ''' <summary>Puts amount and description after the form's own controls and lists the first
         ''' bank account; the form calls it once its controls are in place.</summary>
         Protected Sub Start()
-            pnlTop.Controls.AddRange({New Label With {.Text = "Amount", .AutoSize = True}, txtAmount,
-                                      New Label With {.Text = "Description", .AutoSize = True}, txtDescr})
+            pnlTop.Controls.AddRange({Caption("Amount"), txtAmount, Caption("Description"), txtDescr})
             Attempt(Text, [GetType]().Name, "Start()", Sub() FillBanks(cboBank, Authorization))
         End Sub
 
@@ -41,6 +41,10 @@ Namespace AF_Accounts
                         LoadRows()
                     End Sub)
         End Sub
+
+        Private Shared Function Caption(text As String) As Label
+            Return New Label With {.Text = text, .AutoSize = True, .Margin = New Padding(3, 6, 3, 0)}
+        End Function
 
         ''' <summary>Tells the problem, if there is one, and returns whether there was.</summary>
         Protected Function Refused(problem As String) As Boolean

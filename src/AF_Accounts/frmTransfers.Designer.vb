@@ -9,10 +9,12 @@ Namespace AF_Accounts
             Me.cboTo = New System.Windows.Forms.ComboBox()
             Me.SuspendLayout()
             Me.lblFrom.AutoSize = True
+            Me.lblFrom.Margin = New System.Windows.Forms.Padding(3, 6, 3, 0)
             Me.lblFrom.Text = "From"
             Me.cboFrom.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cboFrom.Width = 260
             Me.lblTo.AutoSize = True
+            Me.lblTo.Margin = New System.Windows.Forms.Padding(3, 6, 3, 0)
             Me.lblTo.Text = "To"
             Me.cboTo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cboTo.Width = 260

@@ -48,6 +48,10 @@ Namespace AF_Accounts
             Figures.Rows.Clear()
             If cboAccount.SelectedIndex >= 0 Then Attempt(MSGTITLE, MCONTROL, "ShowFigures()", AddressOf AddFigures)
             Grid.DataSource = Figures
+            Grid.Cols(0).Width = 150
+            For c As Integer = 1 To Grid.Cols.Count - 1
+                Grid.Cols(c).Format = "N2"
+            Next
         End Sub
 
         Private Sub AddFigures()

@@ -10,8 +10,8 @@ Namespace AF_Adjustments
             Me.cboType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cboType.Width = 140
             Me.cboType.Items.AddRange(New Object() {"B Bank charge", "I Interest", "N NSF", "E Expense", "R Revenue"})
-            Me.pnlTop.SetFlowBreak(Me.cboType, True)
             Me.lblAccount.AutoSize = True
+            Me.lblAccount.Margin = New System.Windows.Forms.Padding(3, 6, 3, 0)
             Me.lblAccount.Text = "Account"
             Me.cboAccount.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cboAccount.Width = 260

@@ -27,6 +27,9 @@ Namespace AF_Banks
                     Next
                 End Sub)
             Grid.DataSource = Summary
+            For c As Integer = 1 To Grid.Cols.Count - 1
+                Grid.Cols(c).Format = "N2"
+            Next
         End Sub
 
         Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
