@@ -24,7 +24,7 @@ Namespace AF_Master
         Protected ReadOnly Defaults As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Protected Required As String() = {}
         ''' <summary>The rows shown, every column as text; the database types are in ColumnTypes.</summary>
-        Protected Rows As DataTable
+        Protected Friend Rows As DataTable
         Protected ReadOnly ColumnTypes As New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
 
         Protected Sub New()
@@ -103,7 +103,7 @@ Namespace AF_Master
         End Function
 
         ''' <summary>Writes the new and changed rows; nothing is written when one is not valid.</summary>
-        Protected Function SaveRows() As Boolean
+        Protected Overridable Function SaveRows() As Boolean
             Grid.EndEdit()
             Dim changed As DataRow() = Rows.Rows.Cast(Of DataRow).Where(Function(r) r.RowState = DataRowState.Added OrElse r.RowState = DataRowState.Modified).ToArray()
             For Each r As DataRow In changed
