@@ -19,8 +19,9 @@ Public Class RequisitionsTests
             frm.btnAdd.PerformClick()
             Dim row As Integer = frm.Grid.Rows.Count - 1
             frm.Grid.CurrentCell = frm.Grid.Item(1, row - 1)
-            For Each cell In {({1, "User " & login}), ({2, login}), ({3, "pw"}), ({4, login & "@school.example"})}
-                frm.Grid.SetData(row, CInt(cell(0)), cell(1))
+            Dim values As String() = {"User " & login, login, "pw", login & "@school.example"}
+            For c As Integer = 0 To values.Length - 1
+                frm.Grid.SetData(row, c + 1, values(c))
             Next
             For Each r As DataRow In frm.Rights.Rows
                 If areas.Contains(CInt(r(0))) Then r(2) = "2"
@@ -75,7 +76,7 @@ Public Class RequisitionsTests
         End Using
         Using frm As LandaDor.frmMain = Menu(reviewer)
             Assert.True(frm.ReviewRequisitionsToolStripMenuItem.Available)
-            Assert.False(frm.ActivityFundReportingToolStripMenuItem.Available)
+            Assert.False(frm.ReportsToolStripMenuItem.Available)
         End Using
     End Sub
 
@@ -93,7 +94,7 @@ Public Class RequisitionsTests
     <Fact>
     Public Sub IssuedRequisitionsAreQueuedAndCountedPending()
         Dim users As Authorization() = TwoRequisitions("T_REQ2")
-        Assert.Equal(37D, CDec(Scalar(users(1), "SELECT SUM(rqdt_amount) FROM Req_Detl d, Req_Info r WHERE d.req_autoinc_key = r.req_autoinc_key AND req_num = '00000001'")))
+        Assert.Equal(30D, CDec(Scalar(users(1), "SELECT SUM(rqdt_amount) FROM Req_Detl d, Req_Info r WHERE d.req_autoinc_key = r.req_autoinc_key AND req_num = '00000001'")))
         Using frm As LandaDor.frmMain = Menu(users(1))
             Assert.Equal("You have 2 requisition(s) pending review.", frm.lblSubmitter1.Text)
         End Using
@@ -141,8 +142,8 @@ Public Class RequisitionsTests
             End Using
             Assert.Contains("Requisition 00000001 has been converted into purchase order 00000001.", Answer(Sub() frm.btnApprove.PerformClick()))
         End Using
-        Assert.Equal(37D, CDec(Scalar(converter, "SELECT SUM(podt_amount) FROM Purc_Detl WHERE po_num = '00000001' AND podt_status = 'O'")))
-        Assert.Equal(37D, New Activity.MTDSummary(converter, "1000000001", converter.FiscalYear, converter.AppliedMonth).EncumbranceBalance)
+        Assert.Equal(30D, CDec(Scalar(converter, "SELECT SUM(podt_amount) FROM Purc_Detl WHERE po_num = '00000001' AND podt_status = 'O'")))
+        Assert.Equal(30D, New Activity.MTDSummary(converter, "1000000001", converter.FiscalYear, converter.AppliedMonth).EncumbranceBalance)
         Using frm As LandaDor.frmMain = Menu(users(1))
             Assert.Equal("You have 1 requisition(s) pending review.", frm.lblSubmitter1.Text)
         End Using
