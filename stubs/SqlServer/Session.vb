@@ -64,13 +64,13 @@ Friend Class Session
         Return True
     End Function
 
-    Private Sub Send(payload As Byte(), Optional type As Integer = 4)
+    Private Sub Send(payload As Byte())
         Dim room = packetSize - 8
         Dim pos = 0, id = 1
         Do
             Dim n = Math.Min(room, payload.Length - pos)
             Dim p(n + 7) As Byte
-            p(0) = CByte(type)
+            p(0) = 4
             p(1) = CByte(If(pos + n >= payload.Length, 1, 0))
             p(2) = CByte((n + 8) >> 8) : p(3) = CByte((n + 8) And &HFF)
             p(4) = CByte(spid >> 8) : p(5) = CByte(spid And &HFF)
@@ -159,7 +159,7 @@ Friend Class Session
         Try
             If Not user.Equals(Program.Setting("login"), StringComparison.OrdinalIgnoreCase) OrElse
                Encoding.Unicode.GetString(pwd) <> Program.Setting("password") Then
-                Console.WriteLine(Now.ToString("s") & " login failed for '" & user & "'")
+                Console.WriteLine(Now.ToString("s") & " login failed for '" & user & "' from " & field(48) & " on " & field(36))
                 w.Message(&HAA, 18456, 14, "Login failed for user '" & user & "'.")
                 w.Done(&HFD, 2, 0, 0)
                 Send(w.Buf.ToArray())
@@ -177,8 +177,8 @@ Friend Class Session
             Send(w.Buf.ToArray())
             Return False
         End Try
-        packetSize = Math.Max(512, Math.Min(32767, BitConverter.ToInt32(d, 8)))
-        If packetSize = 0 Then packetSize = 4096
+        Dim asked = BitConverter.ToInt32(d, 8)
+        packetSize = If(asked = 0, 4096, Math.Max(512, Math.Min(32767, asked)))
         w.EnvChange(1, catalog, "master")
         w.Message(&HAB, 5701, 0, "Changed database context to '" & catalog & "'.")
         w.EnvChangeBytes(7, Collation, {})
@@ -277,6 +277,7 @@ Friend Class Session
         Using c As New NpgsqlCommand(sql, pg)
             c.ExecuteNonQuery()
         End Using
+        pg.ReloadTypes() ' the helpers add types (citext) that Npgsql must know in every later session
     End Sub
 
     Private Sub UseCatalog(name As String, w As TdsWriter)
@@ -418,7 +419,8 @@ Friend Class Session
     End Class
 
     ' Writes COLMETADATA and the rows; gives the row count.
-    Private Function WriteResult(r As NpgsqlDataReader, w As TdsWriter) As Long
+    Private Function WriteResult(r As NpgsqlDataReader, out As TdsWriter) As Long
+        Dim w As New TdsWriter()
         Dim n = r.FieldCount
         Dim rows As New List(Of Object())
         While r.Read()
@@ -450,6 +452,7 @@ Friend Class Session
                 WriteValue(w, cols(i), row(i))
             Next
         Next
+        out.Bytes(w.Buf.ToArray())
         Return rows.Count
     End Function
 
@@ -524,12 +527,12 @@ Friend Class Session
                 Dim days = (d.Date - New DateTime(1900, 1, 1)).Days
                 Dim ticks = CLng(Math.Round((d - d.Date).Ticks / 10000D * 3D / 10D))
                 If ticks >= 25920000 Then days += 1 : ticks = 0
-                w.U8(8) : w.I32(days) : w.I32(CInt(CUInt(ticks)))
+                w.U8(8) : w.I32(days) : w.I32(CInt(ticks))
             Case Kind.Dec
                 If isNull Then w.U8(0) : Return
                 Dim d = Math.Round(CDec(v), c.Scale, MidpointRounding.AwayFromZero)
                 Dim bits = Decimal.GetBits(d)
-                Dim mag = (New Numerics.BigInteger(CUInt(bits(2))) << 64) + (New Numerics.BigInteger(CUInt(bits(1))) << 32) + New Numerics.BigInteger(CUInt(bits(0)))
+                Dim mag = (New Numerics.BigInteger(bits(2) And &HFFFFFFFFL) << 64) + (New Numerics.BigInteger(bits(1) And &HFFFFFFFFL) << 32) + New Numerics.BigInteger(bits(0) And &HFFFFFFFFL)
                 mag *= Numerics.BigInteger.Pow(10, c.Scale - ((bits(3) >> 16) And &HFF))
                 Dim raw = mag.ToByteArray()
                 Dim out(c.Size - 2) As Byte
