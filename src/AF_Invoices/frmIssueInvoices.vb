@@ -12,6 +12,7 @@ Namespace AF_Invoices
         Public Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
             Text = "Invoices"
+            ClientSize = New Size(860, 420)
             btnAdd.Visible = False
             TableName = "PURC_DETL d, PURC_INFO p"
             KeyColumn = "d.PODT_AUTOINC_KEY"
