@@ -260,9 +260,9 @@ Partial Friend Class frmMain
         dp = New ReflectAsm
         Try
             dp.GetSomeReflectionInYourLife(ListBox1)
-            ' The list box is moved to the form's top-left corner and shown only after it has been
-            ' filled. If filling throws, it stays hidden.
-            ListBox1.Location = New Point(8, 8)
+            ' The list box is moved to the form's top-left corner, below the menu, and shown only
+            ' after it has been filled. If filling throws, it stays hidden.
+            ListBox1.Location = New Point(8, MenuStrip1.Bottom + 8)
             ListBox1.Visible = True
         Catch excp As Exception
             MsgBox(excp.Message, MsgBoxStyle.Exclamation, MSGTITLE)
