@@ -31,7 +31,7 @@ Namespace AF_Requisitions
             Me.lblBank.Margin = New System.Windows.Forms.Padding(3, 8, 3, 0)
             Me.lblBank.Text = "Bank account:"
             Me.cboBank.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-            Me.cboBank.Width = 140
+            Me.cboBank.Width = 180
             Me.lblVendor.AutoSize = True
             Me.lblVendor.Margin = New System.Windows.Forms.Padding(3, 8, 3, 0)
             Me.lblVendor.Text = "Vendor:"
@@ -52,7 +52,7 @@ Namespace AF_Requisitions
             Me.pnlButtons.FlowDirection = System.Windows.Forms.FlowDirection.RightToLeft
             Me.pnlButtons.Height = 36
             Me.pnlButtons.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnClose, Me.btnSave, Me.btnAddLine})
-            Me.ClientSize = New System.Drawing.Size(820, 520)
+            Me.ClientSize = New System.Drawing.Size(920, 520)
             Me.Controls.Add(Me.gridLines)
             Me.Controls.Add(Me.pnlNew)
             Me.Controls.Add(Me.gridReqs)

@@ -21,6 +21,7 @@ Namespace AF_Users
 
         ''' <summary>The selected user's rights: ASSM_ID, Area, Rights (text 0, 1 or 2).</summary>
         Friend Rights As DataTable
+        Private _Shown As DataRow
 
         Public Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
@@ -44,9 +45,12 @@ Namespace AF_Users
             Return If(Grid.CurrentRow Is Nothing, Nothing, TryCast(Grid.CurrentRow.Tag, DataRow))
         End Function
 
-        ''' <summary>Shows the rights and role of the selected user (none for a user not yet saved).</summary>
+        ''' <summary>Shows the rights and role of the selected user (none for a user not yet saved); moving
+        ''' within the same user's row keeps what was typed.</summary>
         Private Sub ShowRights(sender As Object, e As EventArgs)
             Dim r As DataRow = SelectedUser()
+            If sender IsNot Nothing AndAlso r Is _Shown Then Return
+            _Shown = r
             Dim key As Integer = If(r Is Nothing OrElse CStr(r(KeyColumn)) = "", 0, CInt(r(KeyColumn)))
             Dim rw As New Dictionary(Of Integer, Integer)
             Dim role As String = ""
@@ -80,6 +84,7 @@ Namespace AF_Users
             Next
             GridRights.DataSource = Rights
             GridRights.Cols(0).Visible = False
+            GridRights.Cols(1).Width = 190
             cboRole.SelectedIndex = Math.Max(0, ROLES.IndexOf(If(role = "", " ", role)))
         End Sub
 
