@@ -36,6 +36,9 @@ Namespace AF_Reconciliation
                 figures.Rows.Add(bank, s.AccountBegMonthBalance, s.ReceiptsIssuedBalance, s.ChecksIssuedBalance, s.AdjustTotalBalance, s.EndingBalance)
             Next
             Grid.DataSource = figures
+            For c As Integer = 1 To 5
+                Grid.Cols(c).Format = "N2"
+            Next
         End Sub
 
         Private Function Query(sql As String, ParamArray values() As Object) As DataTable

@@ -79,6 +79,9 @@ Namespace AF_Reporting
             table.Rows.Add("Outstanding checks", m.ChecksOutstanding, y.ChecksOutstanding)
             table.Rows.Add("Outstanding checks, earlier years", m.ChecksOutstandingPrior, y.ChecksOutstandingPrior)
             Grid.DataSource = table
+            Grid.Cols(0).Width = 220
+            Grid.Cols(1).Format = "N2"
+            Grid.Cols(2).Format = "N2"
         End Sub
 
         Private Sub btnShow_Click(sender As Object, e As EventArgs) Handles btnShow.Click

@@ -48,6 +48,7 @@ Namespace AF_Reporting
             For Each c In {"Type", "Number", "Date", "Name", "Amount", "Bank Account", "Fiscal Year"}.Select(Function(caption, i) (caption, i))
                 Grid.SetData(0, c.i, c.caption)
             Next
+            Grid.Cols(4).Format = "N2"
             lblCount.Text = $"{found.Rows.Count} found"
         End Sub
 
