@@ -144,6 +144,7 @@ Public Class RequisitionsTests
         End Using
         Assert.Equal(30D, CDec(Scalar(converter, "SELECT SUM(podt_amount) FROM Purc_Detl WHERE po_num = '00000001' AND podt_status = 'O'")))
         Assert.Equal(30D, New Activity.MTDSummary(converter, "1000000001", converter.FiscalYear, converter.AppliedMonth).EncumbranceBalance)
+        Assert.Equal(25D, CDec(Scalar(converter, "SELECT af_ytd_encumbered FROM Acct_Info WHERE af_acct_num = '0001'")))
         Using frm As LandaDor.frmMain = Menu(users(1))
             Assert.Equal("You have 1 requisition(s) pending review.", frm.lblSubmitter1.Text)
         End Using

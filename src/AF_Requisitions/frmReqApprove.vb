@@ -33,6 +33,13 @@ Namespace AF_Requisitions
                      "SELECT @p2, @p3, @p4, af_acct_num, as_acct_num, ocex_code, rqdt_descr, rqdt_qty, rqdt_unitp, rqdt_qty * rqdt_unitp, 'O' " &
                      "FROM Req_Detl WHERE req_autoinc_key = @p1 ORDER BY rqdt_autoinc_key",
                  entry(0), entry(4), fiscalYear, number)
+            ' As a purchase order issued directly, each line adds to its subaccount's and account's encumbered totals.
+            For Each line As DataRow In Fill(Authorization.ConnectionString, "SELECT af_acct_num, as_acct_num, rqdt_qty * rqdt_unitp FROM Req_Detl WHERE req_autoinc_key = @p1", entry(0)).Rows
+                Exec(tx, "UPDATE Acct_Sub SET as_mtd_encumbered = as_mtd_encumbered + @p1, as_ytd_encumbered = as_ytd_encumbered + @p1 " &
+                         "WHERE bank_acct_num = @p2 AND af_acct_num = @p3 AND as_acct_num = @p4", line(2), entry(4), line(0), line(1))
+                Exec(tx, "UPDATE Acct_Info SET af_mtd_encumbered = af_mtd_encumbered + @p1, af_ytd_encumbered = af_ytd_encumbered + @p1 " &
+                         "WHERE bank_acct_num = @p2 AND af_acct_num = @p3", line(2), entry(4), line(0))
+            Next
             Exec(tx, "UPDATE Req_Info SET req_status = 'C', po_autoinc_key = " &
                      "(SELECT po_autoinc_key FROM Purc_Info WHERE bank_acct_num = @p2 AND po_fisyr = @p3 AND po_num = @p4) WHERE req_autoinc_key = @p1",
                  entry(0), entry(4), fiscalYear, number)
