@@ -39,10 +39,7 @@ Public Class CloseoutTests
             Answer(Sub() school.btnSave.PerformClick())
         End Using
         Using vendors As New AF_Vendors.frmVendors(auth)
-            Dim last As Integer = vendors.Grid.Rows.Count - 1
-            Assert.Equal("ACME SUPPLY", vendors.Grid.GetData(last, 2))
-            Assert.Equal("O", vendors.Grid.GetData(last, 3))
-            Assert.Equal((CInt(vendors.Grid.GetData(last, 1)) - 1).ToString("D5"), If(last > 1, vendors.Grid.GetData(last - 1, 1), "00000"))
+            Assert.Equal({"00001", "ACME SUPPLY", "O"}, {1, 2, 3}.Select(Function(c) CStr(vendors.Grid.GetData(1, c))))
         End Using
         Assert.Equal("Lincoln High", New Activity.School(auth).Name)
     End Sub
