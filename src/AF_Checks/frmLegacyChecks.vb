@@ -1,9 +1,10 @@
 Namespace AF_Checks
+    ''' <summary>Legacy Outstanding Checks: Clear Checks for the checks of earlier fiscal years.</summary>
     Public Class frmLegacyChecks
-        Inherits Form
+        Inherits frmClearChecks
 
         Public Sub New(authorization As AF_Master.Authorization)
-            Text = "frmLegacyChecks"
+            MyBase.New(authorization, "CHKS_FISYR < @p1", "Legacy Outstanding Checks")
         End Sub
     End Class
 End Namespace

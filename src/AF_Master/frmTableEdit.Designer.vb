@@ -33,11 +33,11 @@ Namespace AF_Master
             Me.PerformLayout()
         End Sub
 
-        Protected WithEvents Grid As C1.Win.C1FlexGrid.C1FlexGrid
-        Protected WithEvents pnlTop As System.Windows.Forms.FlowLayoutPanel
+        Protected Friend WithEvents Grid As C1.Win.C1FlexGrid.C1FlexGrid
+        Protected Friend WithEvents pnlTop As System.Windows.Forms.FlowLayoutPanel
         Protected WithEvents pnlButtons As System.Windows.Forms.FlowLayoutPanel
-        Protected WithEvents btnAdd As System.Windows.Forms.Button
-        Protected WithEvents btnSave As System.Windows.Forms.Button
+        Protected Friend WithEvents btnAdd As System.Windows.Forms.Button
+        Protected Friend WithEvents btnSave As System.Windows.Forms.Button
         Protected WithEvents btnClose As System.Windows.Forms.Button
     End Class
 End Namespace

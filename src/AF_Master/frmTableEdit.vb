@@ -16,6 +16,8 @@ Namespace AF_Master
         ''' <summary>The identity key: listed but never written.</summary>
         Protected KeyColumn As String
         Protected Columns As String() = {}
+        ''' <summary>Columns listed before Columns, read-only and never written.</summary>
+        Protected Locked As String() = {}
         Protected Captions As String() = {}
         ''' <summary>A WHERE clause over @p1, @p2 ... taking FilterValues in order.</summary>
         Protected Filter As String = ""
@@ -40,7 +42,7 @@ Namespace AF_Master
         Protected Sub LoadRows()
             Dim typed As New DataTable(TableName)
             Using cn As New SqlConnection(Authorization.ConnectionString)
-                Using da As New SqlDataAdapter($"SELECT {KeyColumn}, {String.Join(", ", Columns)} FROM {TableName}" &
+                Using da As New SqlDataAdapter($"SELECT {KeyColumn}, {String.Join(", ", Locked.Concat(Columns))} FROM {TableName}" &
                                                If(Filter = "", "", " WHERE " & Filter) & $" ORDER BY {KeyColumn}", cn)
                     For i As Integer = 0 To FilterValues.Count - 1
                         da.SelectCommand.Parameters.AddWithValue("@p" & (i + 1), FilterValues(i))
@@ -58,12 +60,20 @@ Namespace AF_Master
                 Rows.Rows.Add(r.ItemArray.Select(Function(v) If(IsDBNull(v), "", AsText(v))).ToArray())
             Next
             Rows.AcceptChanges()
+            For c As Integer = 1 To Locked.Length
+                Rows.Columns(c).ReadOnly = True
+            Next
             Grid.DataSource = Rows
             Grid.Cols(0).Visible = False
             For c As Integer = 0 To Captions.Length - 1
                 Grid.SetData(0, c + 1, Captions(c))
             Next
         End Sub
+
+        ''' <summary>The row of the grid's current cell, or Nothing.</summary>
+        Protected Function Selected() As DataRow
+            Return If(Grid.CurrentCell Is Nothing, Nothing, Rows.Rows(Grid.CurrentCell.RowIndex))
+        End Function
 
         Private Shared Function AsText(v As Object) As String
             If TypeOf v Is Date Then Return CDate(v).ToString("MM/dd/yyyy")
@@ -89,7 +99,7 @@ Namespace AF_Master
         End Function
 
         Private Function Caption(name As String) As String
-            Dim i As Integer = Array.FindIndex(Columns, Function(c) String.Equals(c, name, StringComparison.OrdinalIgnoreCase))
+            Dim i As Integer = Array.FindIndex(Locked.Concat(Columns).ToArray(), Function(c) String.Equals(c, name, StringComparison.OrdinalIgnoreCase))
             Return If(i >= 0 AndAlso i < Captions.Length, Captions(i), name)
         End Function
 
@@ -137,7 +147,7 @@ Namespace AF_Master
                     Next
                 End Using
             Catch ex As Exception
-                ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
+                Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "SaveRows()", ex.Message)
                 MsgBox(ex.Message, MsgBoxStyle.Critical, Text)
                 Return False
             End Try
