@@ -76,9 +76,9 @@ Namespace AF_Checks
                     Dim last As Object = Run(cn, "SELECT MAX(CHKS_NUM) FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1", bank)
                     Dim number As String = (If(IsDBNull(last), 0, CInt(last)) + 1).ToString("D8")
                     Dim total As Decimal = Lines.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Amount")))
-                    Run(cn, "INSERT INTO CHKS_INFO (BANK_ACCT_NUM, CHKS_FISYR, CHKS_NUM, CHKS_APPLIED_DATE, CHKS_STATUS, CHKS_RECON_SW, CHKS_AMOUNT, VEND_NUMBER) " &
-                        "VALUES (@p1, @p2, @p3, @p4, 'O', 'N', @p5, @p6)",
-                        bank, Authorization.FiscalYear, number, Authorization.AppliedDate, total, cboVendor.SelectedValue)
+                    Run(cn, "INSERT INTO CHKS_INFO (BANK_ACCT_NUM, CHKS_FISYR, CHKS_NUM, CHKS_APPLIED_DATE, CHKS_STATUS, CHKS_RECON_SW, CHKS_AMOUNT, VEND_NUMBER, CHKS_PAYEE_NAME) " &
+                        "VALUES (@p1, @p2, @p3, @p4, 'O', 'N', @p5, @p6, @p7)",
+                        bank, Authorization.FiscalYear, number, Authorization.AppliedDate, total, cboVendor.SelectedValue, cboVendor.Text)
                     Dim key As Integer = CInt(Run(cn, "SELECT CHKS_AUTOINC_KEY FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1 AND CHKS_NUM = @p2", bank, number))
                     For Each r As DataRow In Lines.Rows
                         Run(cn, "INSERT INTO CHKS_DETL (CHKS_AUTOINC_KEY, BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT) VALUES (@p1, @p2, @p3, @p4, @p5)",

@@ -14,11 +14,11 @@ Namespace AF_Checks
         Public Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
             InitializeComponent()
-            TableName = "CHKS_INFO c, VEND_INFO v"
+            TableName = "CHKS_INFO"
             KeyColumn = "CHKS_AUTOINC_KEY"
-            Locked = {"BANK_ACCT_NUM", "CHKS_NUM", "CHKS_APPLIED_DATE", "VEND_NAME", "CHKS_AMOUNT", "CHKS_STATUS"}
+            Locked = {"BANK_ACCT_NUM", "CHKS_NUM", "CHKS_APPLIED_DATE", "CHKS_PAYEE_NAME", "CHKS_AMOUNT", "CHKS_STATUS"}
             Captions = {"Bank Account", "Check", "Date", "Pay To", "Amount", "Status"}
-            Filter = "c.VEND_NUMBER = v.VEND_NUMBER AND CHKS_FISYR = @p1"
+            Filter = "CHKS_FISYR = @p1"
             FilterValues.Add(authorization.FiscalYear)
             btnAdd.Visible = False
             btnSave.Visible = False
@@ -32,7 +32,7 @@ Namespace AF_Checks
                 Return
             End If
             Printed.Clear()
-            Printed.AddRange({$"Check No. {r("CHKS_NUM")}", $"Date: {r("CHKS_APPLIED_DATE")}", $"Pay to the order of: {r("VEND_NAME")}",
+            Printed.AddRange({$"Check No. {r("CHKS_NUM")}", $"Date: {r("CHKS_APPLIED_DATE")}", $"Pay to the order of: {r("CHKS_PAYEE_NAME")}",
                               $"Amount: {CDec(r("CHKS_AMOUNT")):N2}", "", "Account  Subaccount  Amount"})
             Try
                 Using da As New SqlDataAdapter("SELECT AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT FROM CHKS_DETL WHERE CHKS_AUTOINC_KEY = @p1 ORDER BY CKDT_AUTOINC_KEY", Authorization.ConnectionString)

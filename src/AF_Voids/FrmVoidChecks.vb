@@ -11,11 +11,11 @@ Namespace AF_Voids
         Public Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
             Text = "Void Checks"
-            TableName = "CHKS_INFO c, VEND_INFO v"
+            TableName = "CHKS_INFO"
             KeyColumn = "CHKS_AUTOINC_KEY"
-            Locked = {"BANK_ACCT_NUM", "CHKS_FISYR", "CHKS_NUM", "CHKS_APPLIED_DATE", "VEND_NAME", "CHKS_AMOUNT"}
+            Locked = {"BANK_ACCT_NUM", "CHKS_FISYR", "CHKS_NUM", "CHKS_APPLIED_DATE", "CHKS_PAYEE_NAME", "CHKS_AMOUNT"}
             Captions = {"Bank Account", "Year", "Check", "Date", "Pay To", "Amount"}
-            Filter = "c.VEND_NUMBER = v.VEND_NUMBER AND CHKS_STATUS <> 'V' AND CHKS_RECON_SW = 'N'"
+            Filter = "CHKS_STATUS <> 'V' AND CHKS_RECON_SW = 'N'"
             LoadRows()
         End Sub
 
@@ -28,7 +28,7 @@ Namespace AF_Voids
                 "VOIDCHK_TRANSDATE, USER_FULLNAME, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AUTOINC_KEY, CKDT_AMOUNT, CHKS_AUTOINC_KEY) " &
                 "SELECT c.BANK_ACCT_NUM, @p2, @p3, c.CHKS_NUM, c.CHKS_AMOUNT, @p4, GETDATE(), @p5, d.AF_ACCT_NUM, d.AS_ACCT_NUM, d.CKDT_AUTOINC_KEY, d.CKDT_AMOUNT, c.CHKS_AUTOINC_KEY " &
                 "FROM CHKS_INFO c, CHKS_DETL d WHERE c.CHKS_AUTOINC_KEY = d.CHKS_AUTOINC_KEY AND c.CHKS_AUTOINC_KEY = @p1",
-                CInt(r(KeyColumn)), Authorization.FiscalYear, Authorization.AppliedDate, txtRemarks.Text.Trim(), Authorization.Privilege.UserFullName)
+                CInt(r(KeyColumn)), Authorization.FiscalYear, Authorization.AppliedDate, txtRemarks.Text.Trim(), If(Authorization.Privilege.UserFullName, ""))
             AF_Checks.Run(cn, "UPDATE CHKS_INFO SET CHKS_STATUS = 'V' WHERE CHKS_AUTOINC_KEY = @p1", CInt(r(KeyColumn)))
         End Sub
     End Class

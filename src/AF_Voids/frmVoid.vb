@@ -9,6 +9,9 @@ Namespace AF_Voids
 
         Private Const MCONTROL As String = "frmVoid"
 
+        ''' <summary>Whether a reason must be typed before the void.</summary>
+        Protected NeedsReason As Boolean = True
+
         Protected Sub New(authorization As AF_Master.Authorization)
             MyBase.New(authorization)
             InitializeComponent()
@@ -26,7 +29,7 @@ Namespace AF_Voids
             Dim r As DataRow = Selected()
             If r Is Nothing Then
                 MsgBox("Please choose what to void.", MsgBoxStyle.Exclamation, Text)
-            ElseIf txtRemarks.Text.Trim() = "" Then
+            ElseIf NeedsReason AndAlso txtRemarks.Text.Trim() = "" Then
                 MsgBox("Please enter the reason for the void.", MsgBoxStyle.Exclamation, Text)
             ElseIf MsgBox($"Void {Describe(r)}?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
                 Try
