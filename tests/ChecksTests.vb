@@ -2,7 +2,7 @@ Imports AF_Master
 
 Public Class ChecksTests
 
-    Private Const Catalog As String = "T_CHECKS"
+    Private Shared ReadOnly Catalog As String = "T_CHECKS_" & Date.Now.ToString("MMddHHmmss")
     Private Const Bank As String = "1000000001"
 
     Private Shared Function Scalar(auth As Authorization, sql As String, ParamArray values As Object()) As Object
