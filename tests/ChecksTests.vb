@@ -2,7 +2,7 @@ Imports AF_Master
 
 Public Class ChecksTests
 
-    Private Shared ReadOnly Catalog As String = "T_CHECKS_" & Date.Now.ToString("MMddHHmmss")
+    Private Const Catalog As String = "T_CHECKS"
     Private Const Bank As String = "1000000001"
 
     Private Shared Function Scalar(auth As Authorization, sql As String, ParamArray values As Object()) As Object
@@ -87,8 +87,8 @@ Public Class ChecksTests
                                               shown = True
                                               frm.Preview.Close()
                                           End Sub
-            frm.btnPrint.PerformClick()
-            Assert.True(shown)
+            Dim said = Answer(Sub() frm.btnPrint.PerformClick())
+            Assert.True(shown, String.Join("|", said))
             Dim text As String = String.Join(vbLf, frm.Printed)
             Assert.Contains(number, text)
             Assert.Contains("ACME SUPPLY", text)
