@@ -491,6 +491,12 @@ Namespace C1.Win.C1FlexGrid
             Dim s As DataGridViewCellStyle = Grid.DefaultCellStyle
             s.ApplyStyle(Inner)
             Grid.DefaultCellStyle = s
+            ' Mono paints no text in a row lower than the font, so rows grow with the Normal font.
+            If Inner.Font Is Nothing Then Return
+            Grid.RowTemplate.Height = Math.Max(Grid.RowTemplate.Height, Inner.Font.Height + 6)
+            For Each r As DataGridViewRow In Grid.Rows
+                r.Height = Math.Max(r.Height, Grid.RowTemplate.Height)
+            Next
         End Sub
 
         Public Property Font As Font
