@@ -10,6 +10,8 @@ Namespace AF_Checks
             Me.btnPrint.Text = "Print"
             Me.pnlButtons.Controls.Add(Me.btnPrint)
             Me.Preview.Document = Me.Document
+            Me.Preview.PrintPreviewControl.Zoom = 1.0R
+            Me.Preview.ClientSize = New System.Drawing.Size(900, 700)
             Me.Text = "Print Checks"
         End Sub
 
