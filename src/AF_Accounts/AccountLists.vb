@@ -1,16 +1,14 @@
-Imports System.Data.SqlClient
-
 Namespace AF_Accounts
     ''' <summary>
     ''' What the account, transfer, adjustment and bank forms share: the lists of bank accounts and
-    ''' subaccounts they offer, and running their SQL with @p1, @p2 ... taking the values in order.
+    ''' subaccounts they offer, and how their errors are told.
     ''' </summary>
     Friend Module AccountLists
 
         ''' <summary>Fills the list with the bank accounts and selects the first.</summary>
         Friend Sub FillBanks(cbo As ComboBox, authorization As AF_Master.Authorization)
             cbo.Items.Clear()
-            For Each r As DataRow In Query(authorization, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
+            For Each r As DataRow In AF_Master.Data.Query(authorization.ConnectionString, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
                 cbo.Items.Add(CStr(r(0)))
             Next
             If cbo.Items.Count > 0 Then cbo.SelectedIndex = 0
@@ -20,7 +18,7 @@ Namespace AF_Accounts
         ''' each shown as "account-subaccount account name / subaccount name".</summary>
         Friend Sub FillSubaccounts(cbo As ComboBox, authorization As AF_Master.Authorization, bank As String, openOnly As Boolean)
             cbo.Items.Clear()
-            For Each r As DataRow In Query(authorization, "SELECT s.AF_ACCT_NUM, s.AS_ACCT_NUM, a.AF_ACCT_NAME, s.AS_ACCT_NAME " &
+            For Each r As DataRow In AF_Master.Data.Query(authorization.ConnectionString, "SELECT s.AF_ACCT_NUM, s.AS_ACCT_NUM, a.AF_ACCT_NAME, s.AS_ACCT_NAME " &
                     "FROM ACCT_SUB s, ACCT_INFO a WHERE s.BANK_ACCT_NUM = a.BANK_ACCT_NUM AND s.AF_ACCT_NUM = a.AF_ACCT_NUM " &
                     "AND s.BANK_ACCT_NUM = @p1" & If(openOnly, " AND s.AS_STATUS = 'O'", "") & " ORDER BY s.AF_ACCT_NUM, s.AS_ACCT_NUM", bank).Rows
                 cbo.Items.Add($"{r(0)}-{r(1)} {r(2)} / {r(3)}")
@@ -43,31 +41,6 @@ Namespace AF_Accounts
                 Return False
             End Try
         End Function
-
-        Friend Function Query(authorization As AF_Master.Authorization, sql As String, ParamArray values() As Object) As DataTable
-            Dim table As New DataTable
-            Using cn As New SqlConnection(authorization.ConnectionString)
-                Using da As New SqlDataAdapter(sql, cn)
-                    For i As Integer = 0 To values.Length - 1
-                        da.SelectCommand.Parameters.AddWithValue("@p" & (i + 1), values(i))
-                    Next
-                    da.Fill(table)
-                End Using
-            End Using
-            Return table
-        End Function
-
-        Friend Sub Execute(authorization As AF_Master.Authorization, sql As String, ParamArray values() As Object)
-            Using cn As New SqlConnection(authorization.ConnectionString)
-                cn.Open()
-                Using cmd As New SqlCommand(sql, cn)
-                    For i As Integer = 0 To values.Length - 1
-                        cmd.Parameters.AddWithValue("@p" & (i + 1), values(i))
-                    Next
-                    cmd.ExecuteNonQuery()
-                End Using
-            End Using
-        End Sub
 
     End Module
 End Namespace

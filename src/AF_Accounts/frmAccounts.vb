@@ -38,7 +38,7 @@ Namespace AF_Accounts
         Private Sub FillAccounts()
             cboAccount.Items.Clear()
             cboAccount.Items.Add(ALLACCOUNTS)
-            For Each r As DataRow In Query(Authorization, "SELECT AF_ACCT_NUM, AF_ACCT_NAME FROM ACCT_INFO WHERE BANK_ACCT_NUM = @p1 ORDER BY AF_ACCT_NUM", cboBank.Text).Rows
+            For Each r As DataRow In AF_Master.Data.Query(Authorization.ConnectionString, "SELECT AF_ACCT_NUM, AF_ACCT_NAME FROM ACCT_INFO WHERE BANK_ACCT_NUM = @p1 ORDER BY AF_ACCT_NUM", cboBank.Text).Rows
                 cboAccount.Items.Add($"{r(0)} {r(1)}")
             Next
             cboAccount.SelectedIndex = 0

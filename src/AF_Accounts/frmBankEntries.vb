@@ -55,7 +55,7 @@ Namespace AF_Accounts
         ''' <summary>Runs the INSERT with its values, lists the entry written and empties amount and description.</summary>
         Protected Function Write(sql As String, ParamArray values() As Object) As Boolean
             Return Attempt(Text, [GetType]().Name, "SaveRows()", Sub()
-                                                                    Execute(Authorization, sql, values)
+                                                                    AF_Master.Data.InTransaction(Authorization.ConnectionString, Sub(tx) AF_Master.Data.Command(tx, sql, values).ExecuteNonQuery())
                                                                     LoadRows()
                                                                     txtAmount.Clear()
                                                                     txtDescr.Clear()

@@ -20,7 +20,7 @@ Namespace AF_Banks
             Next
             AF_Accounts.Attempt(MSGTITLE, MCONTROL, "New()",
                 Sub()
-                    For Each bank As DataRow In AF_Accounts.Query(authorization, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
+                    For Each bank As DataRow In AF_Master.Data.Query(authorization.ConnectionString, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows
                         Dim m As New Activity.MTDSummary(authorization, CStr(bank(0)), authorization.FiscalYear, month)
                         Summary.Rows.Add(bank(0), m.AccountBegMonthBalance, m.ReceiptsIssuedBalance, m.ChecksIssuedBalance,
                                          m.AdjustTotalBalance, m.ChecksOutstanding, m.EndingBalance)

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Checks
     ''' <summary>
@@ -20,9 +21,9 @@ Namespace AF_Checks
                 Lines.Columns.Add(name, GetType(String))
             Next
             Try
-                cboBank.DataSource = Fill("SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM")
+                cboBank.DataSource = Query(Authorization.ConnectionString, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM")
                 cboBank.DisplayMember = "BANK_ACCT_NUM"
-                cboVendor.DataSource = Fill("SELECT VEND_NUMBER, VEND_NAME FROM VEND_INFO ORDER BY VEND_NAME")
+                cboVendor.DataSource = Query(Authorization.ConnectionString, "SELECT VEND_NUMBER, VEND_NAME FROM VEND_INFO ORDER BY VEND_NAME")
                 cboVendor.DisplayMember = "VEND_NAME"
                 cboVendor.ValueMember = "VEND_NUMBER"
             Catch ex As Exception
@@ -31,14 +32,6 @@ Namespace AF_Checks
             End Try
             Grid.DataSource = Lines
         End Sub
-
-        Private Function Fill(sql As String) As DataTable
-            Dim table As New DataTable()
-            Using da As New SqlDataAdapter(sql, Authorization.ConnectionString)
-                da.Fill(table)
-            End Using
-            Return table
-        End Function
 
         Private Sub btnAddLine_Click(sender As Object, e As EventArgs) Handles btnAddLine.Click
             Grid.EndEdit()
@@ -54,8 +47,8 @@ Namespace AF_Checks
             For i As Integer = 0 To Lines.Rows.Count - 1
                 Dim r As DataRow = Lines.Rows(i)
                 If Not IsNumeric(r("Amount")) OrElse CDec(r("Amount")) <= 0 Then Return $"The amount on line {i + 1} must be a number above zero."
-                If CInt(Run(cn, "SELECT COUNT(*) FROM ACCT_SUB WHERE BANK_ACCT_NUM = @p1 AND AF_ACCT_NUM = @p2 AND AS_ACCT_NUM = @p3",
-                            bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim())) = 0 Then
+                If CInt(Command(cn, "SELECT COUNT(*) FROM ACCT_SUB WHERE BANK_ACCT_NUM = @p1 AND AF_ACCT_NUM = @p2 AND AS_ACCT_NUM = @p3",
+                                bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim()).ExecuteScalar()) = 0 Then
                     Return $"Line {i + 1}: account {r("Account")} / {r("Subaccount")} is not an account of bank {bank}."
                 End If
             Next
@@ -73,16 +66,16 @@ Namespace AF_Checks
                         MsgBox(message, MsgBoxStyle.Exclamation, MSGTITLE)
                         Return
                     End If
-                    Dim last As Object = Run(cn, "SELECT MAX(CHKS_NUM) FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1", bank)
+                    Dim last As Object = Command(cn, "SELECT MAX(CHKS_NUM) FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1", bank).ExecuteScalar()
                     Dim number As String = (If(IsDBNull(last), 0, CInt(last)) + 1).ToString("D8")
                     Dim total As Decimal = Lines.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Amount")))
-                    Run(cn, "INSERT INTO CHKS_INFO (BANK_ACCT_NUM, CHKS_FISYR, CHKS_NUM, CHKS_APPLIED_DATE, CHKS_STATUS, CHKS_RECON_SW, CHKS_AMOUNT, VEND_NUMBER, CHKS_PAYEE_NAME) " &
+                    Command(cn, "INSERT INTO CHKS_INFO (BANK_ACCT_NUM, CHKS_FISYR, CHKS_NUM, CHKS_APPLIED_DATE, CHKS_STATUS, CHKS_RECON_SW, CHKS_AMOUNT, VEND_NUMBER, CHKS_PAYEE_NAME) " &
                         "VALUES (@p1, @p2, @p3, @p4, 'O', 'N', @p5, @p6, @p7)",
-                        bank, Authorization.FiscalYear, number, Authorization.AppliedDate, total, cboVendor.SelectedValue, cboVendor.Text)
-                    Dim key As Integer = CInt(Run(cn, "SELECT CHKS_AUTOINC_KEY FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1 AND CHKS_NUM = @p2", bank, number))
+                        bank, Authorization.FiscalYear, number, Authorization.AppliedDate, total, cboVendor.SelectedValue, cboVendor.Text).ExecuteNonQuery()
+                    Dim key As Integer = CInt(Command(cn, "SELECT CHKS_AUTOINC_KEY FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1 AND CHKS_NUM = @p2", bank, number).ExecuteScalar())
                     For Each r As DataRow In Lines.Rows
-                        Run(cn, "INSERT INTO CHKS_DETL (CHKS_AUTOINC_KEY, BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT) VALUES (@p1, @p2, @p3, @p4, @p5)",
-                            key, bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim(), CDec(r("Amount")))
+                        Command(cn, "INSERT INTO CHKS_DETL (CHKS_AUTOINC_KEY, BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT) VALUES (@p1, @p2, @p3, @p4, @p5)",
+                            key, bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim(), CDec(r("Amount"))).ExecuteNonQuery()
                     Next
                     Lines.Rows.Clear()
                     Grid.DataSource = Lines

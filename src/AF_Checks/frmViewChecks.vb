@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Drawing.Printing
 
 Namespace AF_Checks
@@ -35,12 +34,8 @@ Namespace AF_Checks
             Printed.AddRange({$"Check No. {r("CHKS_NUM")}", $"Date: {r("CHKS_APPLIED_DATE")}", $"Pay to the order of: {r("CHKS_PAYEE_NAME")}",
                               $"Amount: {CDec(r("CHKS_AMOUNT")):N2}", "", "Account  Subaccount  Amount"})
             Try
-                Using da As New SqlDataAdapter("SELECT AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT FROM CHKS_DETL WHERE CHKS_AUTOINC_KEY = @p1 ORDER BY CKDT_AUTOINC_KEY", Authorization.ConnectionString)
-                    da.SelectCommand.Parameters.AddWithValue("@p1", CInt(r(KeyColumn)))
-                    Dim lines As New DataTable()
-                    da.Fill(lines)
-                    Printed.AddRange(lines.Rows.Cast(Of DataRow).Select(Function(l) $"{l(0),-8} {l(1),-10} {CDec(l(2)),12:N2}"))
-                End Using
+                Dim lines As DataTable = AF_Master.Data.Query(Authorization.ConnectionString, "SELECT AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT FROM CHKS_DETL WHERE CHKS_AUTOINC_KEY = @p1 ORDER BY CKDT_AUTOINC_KEY", CInt(r(KeyColumn)))
+                Printed.AddRange(lines.Rows.Cast(Of DataRow).Select(Function(l) $"{l(0),-8} {l(1),-10} {CDec(l(2)),12:N2}"))
             Catch ex As Exception
                 Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, MCONTROL, "btnPrint_Click()", ex.Message)
                 MsgBox(ex.Message, MsgBoxStyle.Critical, MSGTITLE)

@@ -1,4 +1,5 @@
 Imports AF_Receipts
+Imports AF_Master.Data
 
 Namespace AF_Deposits
     ''' <summary>

@@ -36,7 +36,7 @@ Namespace AF_Invoices
                 Sub(tx)
                     For Each r As DataRow In lines
                         Dim line As New DataTable
-                        Using da As New SqlClient.SqlDataAdapter(Command(tx, "SELECT d.BANK_ACCT_NUM, p.PO_AUTOINC_KEY, d.PO_NUM, d.PODT_AUTOINC_KEY, d.AF_ACCT_NUM, d.AS_ACCT_NUM, d.OCEX_CODE " &
+                        Using da As New SqlClient.SqlDataAdapter(AF_Master.Data.Command(tx, "SELECT d.BANK_ACCT_NUM, p.PO_AUTOINC_KEY, d.PO_NUM, d.PODT_AUTOINC_KEY, d.AF_ACCT_NUM, d.AS_ACCT_NUM, d.OCEX_CODE " &
                                 "FROM PURC_DETL d, PURC_INFO p WHERE d.BANK_ACCT_NUM = p.BANK_ACCT_NUM AND d.PO_FISYR = p.PO_FISYR AND d.PO_NUM = p.PO_NUM " &
                                 "AND d.PODT_AUTOINC_KEY = @p1 AND d.PODT_STATUS = 'O' AND d.INVC_AUTOINC_KEY = 0", CInt(r(0))))
                             da.Fill(line)
@@ -48,7 +48,7 @@ Namespace AF_Invoices
                         invoice("INVC_AMOUNT") = CDec(r("INVC_AMOUNT"))
                         invoice("INVC_APPLIED_DATE") = Authorization.AppliedDate
                         invoice("INVC_STATUS") = "O"
-                        Command(tx, "UPDATE PURC_DETL SET INVC_AUTOINC_KEY = @p1 WHERE PODT_AUTOINC_KEY = @p2",
+                        AF_Master.Data.Command(tx, "UPDATE PURC_DETL SET INVC_AUTOINC_KEY = @p1 WHERE PODT_AUTOINC_KEY = @p2",
                                 Insert(tx, "INVOICES", invoice, "INVC_AUTOINC_KEY"), CInt(r(0))).ExecuteNonQuery()
                     Next
                 End Sub) Then Return False

@@ -40,16 +40,8 @@ Namespace AF_Master
 
         ''' <summary>Reads the rows of TableName that Filter selects into the grid.</summary>
         Protected Sub LoadRows()
-            Dim typed As New DataTable(TableName)
-            Using cn As New SqlConnection(Authorization.ConnectionString)
-                Using da As New SqlDataAdapter($"SELECT {KeyColumn}, {String.Join(", ", Locked.Concat(Columns))} FROM {TableName}" &
-                                               If(Filter = "", "", " WHERE " & Filter) & $" ORDER BY {KeyColumn}", cn)
-                    For i As Integer = 0 To FilterValues.Count - 1
-                        da.SelectCommand.Parameters.AddWithValue("@p" & (i + 1), FilterValues(i))
-                    Next
-                    da.Fill(typed)
-                End Using
-            End Using
+            Dim typed As DataTable = Query(Authorization.ConnectionString, $"SELECT {KeyColumn}, {String.Join(", ", Locked.Concat(Columns))} FROM {TableName}" &
+                                           If(Filter = "", "", " WHERE " & Filter) & $" ORDER BY {KeyColumn}", FilterValues.ToArray())
             Rows = New DataTable(TableName)
             ColumnTypes.Clear()
             For Each c As DataColumn In typed.Columns
@@ -127,23 +119,19 @@ Namespace AF_Master
                 Using cn As New SqlConnection(Authorization.ConnectionString)
                     cn.Open()
                     For Each r As DataRow In changed
-                        Using cmd As New SqlCommand("", cn)
-                            Dim names As New List(Of String)(Columns)
-                            If r.RowState = DataRowState.Added Then
-                                names.AddRange(Defaults.Keys.Where(Function(k) Not names.Contains(k, StringComparer.OrdinalIgnoreCase)))
-                                cmd.CommandText = $"INSERT INTO {TableName} ({String.Join(", ", names)}) VALUES (" &
-                                    String.Join(", ", names.Select(Function(n, i) "@p" & (i + 1))) & ")"
-                            Else
-                                cmd.CommandText = $"UPDATE {TableName} SET " & String.Join(", ", names.Select(Function(n, i) $"{n} = @p{i + 1}")) &
-                                    $" WHERE {KeyColumn} = @p{names.Count + 1}"
-                                cmd.Parameters.AddWithValue($"@p{names.Count + 1}", CInt(r(KeyColumn)))
-                            End If
-                            For i As Integer = 0 To names.Count - 1
-                                Dim value As Object = If(Rows.Columns.Contains(names(i)), Typed(names(i), r(names(i))), Defaults(names(i)))
-                                cmd.Parameters.AddWithValue("@p" & (i + 1), value)
-                            Next
-                            cmd.ExecuteNonQuery()
-                        End Using
+                        Dim names As New List(Of String)(Columns)
+                        Dim sql As String
+                        If r.RowState = DataRowState.Added Then
+                            names.AddRange(Defaults.Keys.Where(Function(k) Not names.Contains(k, StringComparer.OrdinalIgnoreCase)))
+                            sql = $"INSERT INTO {TableName} ({String.Join(", ", names)}) VALUES (" &
+                                String.Join(", ", names.Select(Function(n, i) "@p" & (i + 1))) & ")"
+                        Else
+                            sql = $"UPDATE {TableName} SET " & String.Join(", ", names.Select(Function(n, i) $"{n} = @p{i + 1}")) &
+                                $" WHERE {KeyColumn} = @p{names.Count + 1}"
+                        End If
+                        Dim values As List(Of Object) = names.Select(Function(n) If(Rows.Columns.Contains(n), Typed(n, r(n)), Defaults(n))).ToList()
+                        If r.RowState <> DataRowState.Added Then values.Add(CInt(r(KeyColumn)))
+                        Command(cn, sql, values.ToArray()).ExecuteNonQuery()
                     Next
                 End Using
             Catch ex As Exception

@@ -63,7 +63,7 @@ Namespace AF_OCAS_Exp
             If cboUser.SelectedIndex < 0 Then Return False
             If Not InTransaction(Me, Authorization.ConnectionString,
                 Sub(tx)
-                    Command(tx, $"DELETE FROM {UserTable} WHERE USER_AUTOINC_KEY = @p1 AND {UserPrefix}_FISYR = @p2", UserKey, Authorization.FiscalYear).ExecuteNonQuery()
+                    AF_Master.Data.Command(tx, $"DELETE FROM {UserTable} WHERE USER_AUTOINC_KEY = @p1 AND {UserPrefix}_FISYR = @p2", UserKey, Authorization.FiscalYear).ExecuteNonQuery()
                     For Each r As DataRow In Marked(Rows)
                         Insert(tx, UserTable, New Dictionary(Of String, Object) From {
                             {"USER_AUTOINC_KEY", UserKey}, {CodeKey, CInt(r(0))}, {UserPrefix & "_FISYR", Authorization.FiscalYear}})

@@ -1,3 +1,5 @@
+Imports AF_Master.Data
+
 Namespace AF_Receipts
     ''' <summary>
     ''' Clear Receipts: this year's deposited receipts the bank has not cleared yet; the ones marked

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Receipts
     ''' <summary>
@@ -41,15 +42,7 @@ Namespace AF_Receipts
             MyBase.ReloadRows()
             If Bank Is Nothing Then Return
             Try
-                Dim list As New DataTable
-                Using cn As New SqlConnection(Authorization.ConnectionString)
-                    Using da As New SqlDataAdapter(ListSql, cn)
-                        da.SelectCommand.Parameters.AddWithValue("@p1", Bank)
-                        da.SelectCommand.Parameters.AddWithValue("@p2", Authorization.FiscalYear)
-                        da.Fill(list)
-                    End Using
-                End Using
-                gridList.DataSource = list
+                gridList.DataSource = Query(Authorization.ConnectionString, ListSql, Bank, Authorization.FiscalYear)
                 For c As Integer = 0 To ListCaptions.Length - 1
                     gridList.SetData(0, c, ListCaptions(c))
                 Next

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Receipts
     ''' <summary>

@@ -1,4 +1,4 @@
-Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Reconciliation
     ''' <summary>
@@ -41,21 +41,8 @@ Namespace AF_Reconciliation
             Next
         End Sub
 
-        Private Function Query(sql As String, ParamArray values() As Object) As DataTable
-            Dim table As New DataTable()
-            Using cn As New SqlConnection(Authorization.ConnectionString)
-                Using da As New SqlDataAdapter(sql, cn)
-                    For i As Integer = 0 To values.Length - 1
-                        da.SelectCommand.Parameters.AddWithValue("@p" & (i + 1), values(i))
-                    Next
-                    da.Fill(table)
-                End Using
-            End Using
-            Return table
-        End Function
-
         Private Function Banks() As String()
-            Return Query("SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim()).ToArray()
+            Return Query(Authorization.ConnectionString, "SELECT BANK_ACCT_NUM FROM BANK_INFO ORDER BY BANK_ACCT_NUM").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim()).ToArray()
         End Function
 
         Private Sub btnCloseOut_Click(sender As Object, e As EventArgs) Handles btnCloseOut.Click
@@ -98,8 +85,8 @@ Namespace AF_Reconciliation
                                 bank, fy, d.Month, s.BankBegMonthBalance, s.EndingBalance})
                     writes.Add({"UPDATE BANK_INFO SET BANK_BEG_BALANCE = @p1 WHERE BANK_ACCT_NUM = @p2", s.EndingBalance, bank})
                 Next
-                Dim subs As DataRow() = Query("SELECT BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM FROM ACCT_SUB").Rows.Cast(Of DataRow).ToArray()
-                For Each a As DataRow In Query("SELECT BANK_ACCT_NUM, AF_ACCT_NUM FROM ACCT_INFO").Rows
+                Dim subs As DataRow() = Query(Authorization.ConnectionString, "SELECT BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM FROM ACCT_SUB").Rows.Cast(Of DataRow).ToArray()
+                For Each a As DataRow In Query(Authorization.ConnectionString, "SELECT BANK_ACCT_NUM, AF_ACCT_NUM FROM ACCT_INFO").Rows
                     Dim bank As String = CStr(a(0)).Trim(), af As String = CStr(a(1)).Trim()
                     Dim mine As String() = subs.Where(Function(s) CStr(s(0)).Trim() = bank AndAlso CStr(s(1)).Trim() = af).Select(Function(s) CStr(s(2)).Trim()).ToArray()
                     Dim m As Activity.MTDAccount = Nothing
@@ -115,20 +102,12 @@ Namespace AF_Reconciliation
                 Next
             End If
             writes.Add({"UPDATE CURRENT_VALUES SET CVAL_CURDATE = @p1, CVAL_FISYR = @p2", nextDate, If(nextDate.Month >= 7, nextDate.Year + 1, nextDate.Year)})
-            Using cn As New SqlConnection(Authorization.ConnectionString)
-                cn.Open()
-                Using tx As SqlTransaction = cn.BeginTransaction()
+            InTransaction(Authorization.ConnectionString,
+                Sub(tx)
                     For Each w As Object() In writes
-                        Using cmd As New SqlCommand(CStr(w(0)), cn, tx)
-                            For i As Integer = 1 To w.Length - 1
-                                cmd.Parameters.AddWithValue("@p" & i, w(i))
-                            Next
-                            cmd.ExecuteNonQuery()
-                        End Using
+                        Command(tx, CStr(w(0)), w.Skip(1).ToArray()).ExecuteNonQuery()
                     Next
-                    tx.Commit()
-                End Using
-            End Using
+                End Sub)
         End Sub
     End Class
 End Namespace

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Requisitions
     ''' <summary>
@@ -22,8 +23,8 @@ Namespace AF_Requisitions
             InitializeComponent()
             _Authorization = authorization
             Try
-                _Banks = Fill(authorization.ConnectionString, "SELECT bank_acct_num, bank_name FROM Bank_Info ORDER BY bank_acct_num")
-                _Vendors = Fill(authorization.ConnectionString, "SELECT vend_number, vend_name FROM Vend_Info WHERE vend_status <> 'D' ORDER BY vend_name")
+                _Banks = Query(authorization.ConnectionString, "SELECT bank_acct_num, bank_name FROM Bank_Info ORDER BY bank_acct_num")
+                _Vendors = Query(authorization.ConnectionString, "SELECT vend_number, vend_name FROM Vend_Info WHERE vend_status <> 'D' ORDER BY vend_name")
                 cboBank.Items.AddRange(_Banks.Rows.Cast(Of DataRow).Select(Function(r) $"{r(0)} {r(1)}").ToArray())
                 cboVendor.Items.AddRange(_Vendors.Rows.Cast(Of DataRow).Select(Function(r) $"{r(1)} ({r(0)})").ToArray())
                 If cboBank.Items.Count > 0 Then cboBank.SelectedIndex = 0
@@ -37,7 +38,7 @@ Namespace AF_Requisitions
 
         ''' <summary>Lists the user's requisitions of this fiscal year with where each stands.</summary>
         Private Sub LoadRequisitions()
-            ShowRows(gridReqs, Fill(_Authorization.ConnectionString,
+            ShowRows(gridReqs, Query(_Authorization.ConnectionString,
                 "SELECT r.req_autoinc_key, r.req_num, r.req_applied_date, r.bank_acct_num, r.vend_number, r.req_descr, " &
                 "(SELECT SUM(d.rqdt_qty * d.rqdt_unitp) FROM Req_Detl d WHERE d.req_autoinc_key = r.req_autoinc_key), " &
                 "CASE WHEN r.req_status = 'C' THEN 'Converted' " &
@@ -74,7 +75,7 @@ Namespace AF_Requisitions
                     problem = $"Line {n}: the quantity must be a whole number of at least 1."
                 ElseIf Not IsNumeric(CStr(r(3)).Trim()) Then
                     problem = $"Line {n}: the unit price must be a number."
-                ElseIf CInt(Fill(_Authorization.ConnectionString, "SELECT COUNT(*) FROM Acct_Sub WHERE bank_acct_num = @p1 AND af_acct_num = @p2 AND as_acct_num = @p3",
+                ElseIf CInt(Query(_Authorization.ConnectionString, "SELECT COUNT(*) FROM Acct_Sub WHERE bank_acct_num = @p1 AND af_acct_num = @p2 AND as_acct_num = @p3",
                                  bank, CStr(r(0)).Trim(), CStr(r(1)).Trim()).Rows(0)(0)) = 0 Then
                     problem = $"Line {n}: account {CStr(r(0)).Trim()}-{CStr(r(1)).Trim()} is not an account of bank account {bank}."
                 End If
@@ -100,18 +101,18 @@ Namespace AF_Requisitions
                 InTransaction(_Authorization.ConnectionString,
                     Sub(tx)
                         With _Authorization
-                            number = CInt(Exec(tx, "SELECT ISNULL(MAX(CAST(req_num AS INT)), 0) + 1 FROM Req_Info WHERE req_fisyr = @p1", .FiscalYear)).ToString("00000000")
-                            Exec(tx, "INSERT INTO Req_Info (bank_acct_num, req_fisyr, req_num, vend_number, req_descr, user_autoinc_key, req_applied_date, req_machine_id) " &
-                                     "VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
-                                 _Banks.Rows(cboBank.SelectedIndex)(0), .FiscalYear, number, _Vendors.Rows(cboVendor.SelectedIndex)(0),
-                                 txtDescr.Text.Trim(), .Privilege.UserKey, .AppliedDate, Environment.MachineName)
-                            Dim key As Integer = CInt(Exec(tx, "SELECT req_autoinc_key FROM Req_Info WHERE req_fisyr = @p1 AND req_num = @p2", .FiscalYear, number))
+                            number = CInt(Command(tx, "SELECT ISNULL(MAX(CAST(req_num AS INT)), 0) + 1 FROM Req_Info WHERE req_fisyr = @p1", .FiscalYear).ExecuteScalar()).ToString("00000000")
+                            Command(tx, "INSERT INTO Req_Info (bank_acct_num, req_fisyr, req_num, vend_number, req_descr, user_autoinc_key, req_applied_date, req_machine_id) " &
+                                        "VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
+                                    _Banks.Rows(cboBank.SelectedIndex)(0), .FiscalYear, number, _Vendors.Rows(cboVendor.SelectedIndex)(0),
+                                    txtDescr.Text.Trim(), .Privilege.UserKey, .AppliedDate, Environment.MachineName).ExecuteNonQuery()
+                            Dim key As Integer = CInt(Command(tx, "SELECT req_autoinc_key FROM Req_Info WHERE req_fisyr = @p1 AND req_num = @p2", .FiscalYear, number).ExecuteScalar())
                             For Each r As DataRow In filled
-                                Exec(tx, "INSERT INTO Req_Detl (req_autoinc_key, af_acct_num, as_acct_num, rqdt_qty, rqdt_unitp, rqdt_descr, ocex_code) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, '')",
-                                     key, CStr(r(0)).Trim(), CStr(r(1)).Trim(), CInt(r(2)), CDec(r(3)), CStr(r(4)).Trim())
+                                Command(tx, "INSERT INTO Req_Detl (req_autoinc_key, af_acct_num, as_acct_num, rqdt_qty, rqdt_unitp, rqdt_descr, ocex_code) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, '')",
+                                        key, CStr(r(0)).Trim(), CStr(r(1)).Trim(), CInt(r(2)), CDec(r(3)), CStr(r(4)).Trim()).ExecuteNonQuery()
                             Next
-                            Exec(tx, "INSERT INTO Req_Queue (req_autoinc_key, rapv_autoinc_key, rque_type, rque_level, rque_approved) " &
-                                     "SELECT @p1, rapv_autoinc_key, rapv_type, 0, 0 FROM Req_Approver WHERE rapv_status <> 'D'", key)
+                            Command(tx, "INSERT INTO Req_Queue (req_autoinc_key, rapv_autoinc_key, rque_type, rque_level, rque_approved) " &
+                                        "SELECT @p1, rapv_autoinc_key, rapv_type, 0, 0 FROM Req_Approver WHERE rapv_status <> 'D'", key).ExecuteNonQuery()
                         End With
                     End Sub)
                 MsgBox($"Requisition {number} has been issued.", MsgBoxStyle.Information, MSGTITLE)

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Requisitions
     ''' <summary>
@@ -33,10 +34,10 @@ Namespace AF_Requisitions
 
         Private Sub LoadQueue()
             Dim cs As String = Authorization.ConnectionString
-            Dim approver As DataTable = Fill(cs, "SELECT rapv_autoinc_key FROM Req_Approver WHERE user_autoinc_key = @p1 AND rapv_type = @p2 AND rapv_status <> 'D'",
+            Dim approver As DataTable = Query(cs, "SELECT rapv_autoinc_key FROM Req_Approver WHERE user_autoinc_key = @p1 AND rapv_type = @p2 AND rapv_status <> 'D'",
                                              Authorization.Privilege.UserKey, _Type)
             ApproverKey = If(approver.Rows.Count = 1, CInt(approver.Rows(0)(0)), 0)
-            Queue = Fill(cs, "SELECT r.req_autoinc_key, r.req_num, u.user_fullname, r.req_datetime, r.bank_acct_num, r.vend_number, r.req_descr, " &
+            Queue = Query(cs, "SELECT r.req_autoinc_key, r.req_num, u.user_fullname, r.req_datetime, r.bank_acct_num, r.vend_number, r.req_descr, " &
                 "(SELECT SUM(d.rqdt_qty * d.rqdt_unitp) FROM Req_Detl d WHERE d.req_autoinc_key = r.req_autoinc_key) " &
                 "FROM Req_Queue q, Req_Info r, User_Info u WHERE q.req_autoinc_key = r.req_autoinc_key AND r.user_autoinc_key = u.user_autoinc_key " &
                 "AND q.rque_level = 0 AND q.rque_approved = 0 AND q.rapv_autoinc_key = @p1 AND r.req_fisyr = @p2" &
@@ -54,7 +55,7 @@ Namespace AF_Requisitions
         Private Sub ShowLines(sender As Object, e As EventArgs) Handles Grid.CurrentCellChanged
             Dim r As DataRow = Selected()
             Try
-                ShowRows(gridLines, Fill(Authorization.ConnectionString,
+                ShowRows(gridLines, Query(Authorization.ConnectionString,
                     "SELECT rqdt_autoinc_key, af_acct_num, as_acct_num, rqdt_qty, rqdt_unitp, rqdt_qty * rqdt_unitp, rqdt_descr FROM Req_Detl WHERE req_autoinc_key = @p1 ORDER BY rqdt_autoinc_key",
                     If(r Is Nothing, 0, r(0))), "Account", "Subaccount", "Quantity", "Unit Price", "Amount", "Description")
             Catch ex As Exception
@@ -70,12 +71,12 @@ Namespace AF_Requisitions
 
         ''' <summary>Approves the entry inside the transaction; returns what to tell the user.</summary>
         Protected Overridable Function Approve(tx As SqlTransaction, entry As DataRow) As String
-            Exec(tx, "UPDATE Req_Queue SET rque_approved = 1 WHERE req_autoinc_key = @p1 AND rapv_autoinc_key = @p2 AND rque_level = 0", entry(0), ApproverKey)
+            Command(tx, "UPDATE Req_Queue SET rque_approved = 1 WHERE req_autoinc_key = @p1 AND rapv_autoinc_key = @p2 AND rque_level = 0", entry(0), ApproverKey).ExecuteNonQuery()
             Return $"Requisition {entry(1)} has been approved."
         End Function
 
         Private Function Reject(tx As SqlTransaction, entry As DataRow) As String
-            Exec(tx, "UPDATE Req_Queue SET rque_level = -1 WHERE req_autoinc_key = @p1 AND rapv_autoinc_key = @p2 AND rque_approved = 0", entry(0), ApproverKey)
+            Command(tx, "UPDATE Req_Queue SET rque_level = -1 WHERE req_autoinc_key = @p1 AND rapv_autoinc_key = @p2 AND rque_approved = 0", entry(0), ApproverKey).ExecuteNonQuery()
             Return $"Requisition {entry(1)} has been rejected."
         End Function
 

@@ -28,9 +28,9 @@ Namespace AF_Voids
         End Function
 
         Protected Overrides Sub Void(cn As SqlConnection, r As DataRow)
-            AF_Checks.Run(cn, "UPDATE RECEIPT_DETL SET RCDT_STATUS = 'V' WHERE BANK_ACCT_NUM = @p1 AND RCPT_FISYR = @p2 AND RCPT_NUM = @p3",
-                          r("BANK_ACCT_NUM"), Authorization.FiscalYear, r("RCPT_NUM"))
-            AF_Checks.Run(cn, "UPDATE RECEIPT_INFO SET RCPT_STATUS = 'V' WHERE RCPT_AUTOINC_KEY = @p1", CInt(r(KeyColumn)))
+            AF_Master.Data.Command(cn, "UPDATE RECEIPT_DETL SET RCDT_STATUS = 'V' WHERE BANK_ACCT_NUM = @p1 AND RCPT_FISYR = @p2 AND RCPT_NUM = @p3",
+                                   r("BANK_ACCT_NUM"), Authorization.FiscalYear, r("RCPT_NUM")).ExecuteNonQuery()
+            AF_Master.Data.Command(cn, "UPDATE RECEIPT_INFO SET RCPT_STATUS = 'V' WHERE RCPT_AUTOINC_KEY = @p1", CInt(r(KeyColumn))).ExecuteNonQuery()
         End Sub
     End Class
 End Namespace

@@ -1,19 +1,12 @@
 Imports System.Data.SqlClient
+Imports AF_Master.Data
 
 Namespace AF_Receipts
     ''' <summary>
     ''' The statements the receipt, deposit, purchase-order, invoice and OCAS forms write: each runs
-    ''' inside one transaction, taking @p1, @p2 ... from its values in order.
+    ''' inside one transaction, through AF_Master.Data.
     ''' </summary>
-    Friend Module Data
-
-        Friend Function Command(tx As SqlTransaction, sql As String, ParamArray values() As Object) As SqlCommand
-            Dim cmd As New SqlCommand(sql, tx.Connection, tx)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & (i + 1), values(i))
-            Next
-            Return cmd
-        End Function
+    Friend Module Receipts
 
         ''' <summary>Inserts one row of the named columns; returns the table's highest key after it, when key is named.</summary>
         Friend Function Insert(tx As SqlTransaction, table As String, values As Dictionary(Of String, Object), Optional key As String = "") As Integer
@@ -31,13 +24,7 @@ Namespace AF_Receipts
         ''' <summary>Runs work in one transaction; an error is logged and told, and nothing is written.</summary>
         Friend Function InTransaction(form As AF_Master.frmTableEdit, connectionString As String, work As Action(Of SqlTransaction)) As Boolean
             Try
-                Using cn As New SqlConnection(connectionString)
-                    cn.Open()
-                    Using tx As SqlTransaction = cn.BeginTransaction()
-                        work(tx)
-                        tx.Commit()
-                    End Using
-                End Using
+                AF_Master.Data.InTransaction(connectionString, work)
                 Return True
             Catch ex As Exception
                 Activity.ModLogging.WriteLogEntry(My.Resources.ModuleError, form.GetType().Name, "SaveRows()", ex.Message)
