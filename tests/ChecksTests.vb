@@ -31,6 +31,7 @@ Public Class ChecksTests
                 For c As Integer = 0 To 2
                     frm.Grid.SetData(frm.Lines.Rows.Count, c, line(c))
                 Next
+                frm.Grid.SetData(frm.Lines.Rows.Count, 3, ExpenseCode(auth))
             Next
             Return Answer(Sub() frm.btnSave.PerformClick())
         End Using
@@ -138,7 +139,8 @@ Public Class ChecksTests
             Answer(Sub() frm.btnVoid.PerformClick(), DialogResult.Yes)
         End Using
         Assert.Equal("V", CStr(Scalar(auth, "SELECT CHKS_STATUS FROM CHKS_INFO WHERE CHKS_AUTOINC_KEY = @p1", key)))
-        Assert.Equal(2, CInt(Scalar(auth, "SELECT COUNT(*) FROM VOIDCHECK WHERE CHKS_AUTOINC_KEY = @p1 AND VOIDCHK_REMARKS = 'Wrong vendor' AND USER_FULLNAME = @p2", key, auth.Privilege.UserFullName)))
+        Assert.Equal(2, CInt(Scalar(auth, "SELECT COUNT(*) FROM VOIDCHECK WHERE CHKS_AUTOINC_KEY = @p1 AND VOIDCHK_REMARKS = 'Wrong vendor' AND USER_FULLNAME = @p2 AND OCEX_CODE = @p3",
+                                       key, auth.Privilege.UserFullName, ExpenseCode(auth))))
         Assert.Equal(voided + 10D, Month(auth).VoidChecksBalance)
     End Sub
 

@@ -79,10 +79,13 @@ Public Class CloseoutTests
     End Sub
 
     <Fact>
-    Public Sub SearchFindsACheckByItsNumber()
+    Public Sub SearchFindsACheckByItsNumberAndAnAdjustmentByItsAmountWhateverItsSign()
         Dim auth As Authorization = SignIn("T_FORMS")
         Scalar(auth, "INSERT INTO CHKS_INFO (BANK_ACCT_NUM, CHKS_FISYR, CHKS_NUM, CHKS_PAYEE_NAME, CHKS_APPLIED_DATE, CHKS_AMOUNT) " &
                "VALUES ('1000000001', 2027, '00004711', 'ACME SUPPLY', @p1, 12.34)", #8/3/2026#)
+        ' An expense adjustment is stored negative.
+        Scalar(auth, "INSERT INTO TRANSACTIONS (BANK_ACCT_NUM, TRAN_FISYR, AF_ACCT_NUM, AS_ACCT_NUM, TRAN_TYPE, TRAN_AMT, TRAN_DESCR, TRAN_APPLIED_DATE) " &
+               "VALUES ('1000000001', 2027, '0001', '001', 'E', -40.17, 'Paint', @p1)", #8/3/2026#)
         Using search As New AF_Reporting.frmSearch(auth)
             search.Show()
             search.txtFind.Text = "4711"
@@ -93,6 +96,28 @@ Public Class CloseoutTests
             search.txtFind.Text = "12.34"
             search.btnSearch.PerformClick()
             Assert.Equal("00004711", search.Grid.GetData(1, 1))
+            search.txtFind.Text = "40.17"
+            search.btnSearch.PerformClick()
+            Assert.Equal("Paint", search.Grid.GetData(1, 3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportingShowsAClosedMonthWithTheBalancesItsHistoryHolds()
+        Dim auth As Authorization = SignInOn("T_CLOSE", #2/10/2027#)
+        Scalar(auth, "INSERT INTO TRANSACTIONS (BANK_ACCT_NUM, TRAN_FISYR, AF_ACCT_NUM, AS_ACCT_NUM, TRAN_TYPE, TRAN_AMT, TRAN_DESCR, TRAN_APPLIED_DATE) " &
+               "VALUES ('1000000001', 2027, '0001', '001', 'R', 500, 'Donation', @p1)", #2/10/2027#)
+        Using form As New AF_Reconciliation.frmMonthlyCloseout(auth)
+            CloseOut(form, DialogResult.Yes)
+        End Using
+        Dim beginning As Decimal = CDec(Scalar(auth, "SELECT BHST_BEG_BALANCE FROM BANK_HISTORY WHERE BHST_FISYR = 2027 AND BHST_CURRENT_MONTH = 2"))
+        Using report As New AF_Reporting.frmMain(SignIn("T_CLOSE"))
+            report.Show()
+            report.cboYear.SelectedItem = 2027
+            report.cboMonth.SelectedItem = "February"
+            report.btnShow.PerformClick()
+            Assert.Equal(beginning, CDec(report.Grid.GetData(1, 1)))
+            Assert.Equal(beginning + 500D, CDec(report.Grid.GetData(11, 1)))
         End Using
     End Sub
 

@@ -136,7 +136,7 @@ Public Class ReceiptsTests
         Using frm As New AF_PurchaseOrders2.frmIssuePurchaseOrders(auth)
             frm.Show()
             frm.cboParty.SelectedIndex = frm.cboParty.FindString("Supply Co")
-            Assert.Equal({"Saved."}, Save(frm, lines))
+            Assert.Equal({"Saved."}, Save(frm, lines.Select(Function(l) l.Append(ExpenseCode(auth)).ToArray()).ToArray()))
         End Using
         Return CStr(Scalar("SELECT MAX(PO_NUM) FROM PURC_INFO"))
     End Function
@@ -165,8 +165,25 @@ Public Class ReceiptsTests
             Assert.Contains("is not open", Answer(Sub() stale.btnSave.PerformClick())(0))
         End Using
         Assert.Equal(before + 85.5D, invoiced())
-        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM INVOICES WHERE PO_NUM = @p1", po)))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM INVOICES WHERE PO_NUM = @p1 AND OCEX_CODE = @p2", po, ExpenseCode(auth))))
         Assert.Equal(Scalar("SELECT INVC_AUTOINC_KEY FROM INVOICES WHERE PO_NUM = @p1", po), Scalar("SELECT INVC_AUTOINC_KEY FROM PURC_DETL WHERE PO_NUM = @p1", po))
+    End Sub
+
+    <Fact>
+    Public Sub APurchaseOrderLineNeedsACodeTheUserIsBoldCodedFor()
+        Dim auth As Authorization = SignIn(Catalog)
+        Dim other As String = "56000025118100000000000099"
+        Scalar("INSERT INTO OCAS_EXP (OCEX_CODE, OCEX_DESCR) VALUES (@p1, 'Not bold-coded')", other)
+        Dim po As String = IssuePurchaseOrder(auth, {"0001", "001", "Paper", "5.00"})
+        Assert.Equal(ExpenseCode(auth), CStr(Scalar("SELECT OCEX_CODE FROM PURC_DETL WHERE PO_NUM = @p1", po)))
+        Using frm As New AF_PurchaseOrders2.frmIssuePurchaseOrders(auth)
+            frm.Show()
+            frm.cboParty.SelectedIndex = frm.cboParty.FindString("Supply Co")
+            Assert.Equal({$"Line 1: {other} is not one of your bold-coded expenditure codes."}, Save(frm, {"0001", "001", "Paper", "5.00", other}))
+            frm.Rows.Rows(0)("OCEX_CODE") = ""
+            Assert.Equal({"Line 1: the OCAS expenditure code is required."}, Answer(Sub() frm.btnSave.PerformClick()))
+        End Using
+        Assert.Equal(po, CStr(Scalar("SELECT MAX(PO_NUM) FROM PURC_INFO")))
     End Sub
 
     <Fact>

@@ -48,7 +48,7 @@ Public Class RequisitionsTests
             frm.txtDescr.Text = "Supplies"
             frm.Lines.Rows.Clear()
             For Each line As String() In lines
-                frm.Lines.Rows.Add(line(0), line(1), line(2), line(3), "")
+                frm.Lines.Rows.Add(line(0), line(1), line(2), line(3), "", ExpenseCode(auth))
             Next
             Return Answer(Sub() frm.btnSave.PerformClick())
         End Using

@@ -4,7 +4,8 @@ Imports AF_Master.Data
 Namespace AF_Checks
     ''' <summary>
     ''' Issue Checks: a check to a vendor on one bank account, numbered after the bank's last check,
-    ''' dated with the applied date, open and not reconciled, for the sum of its lines.
+    ''' dated with the applied date, open and not reconciled, for the sum of its lines; each line
+    ''' carries an OCAS expenditure code that the user may use.
     ''' </summary>
     Public Class frmIssueNew
 
@@ -17,7 +18,7 @@ Namespace AF_Checks
         Public Sub New(authorization As AF_Master.Authorization)
             InitializeComponent()
             Me.Authorization = authorization
-            For Each name As String In {"Account", "Subaccount", "Amount"}
+            For Each name As String In {"Account", "Subaccount", "Amount", "Code"}
                 Lines.Columns.Add(name, GetType(String))
             Next
             Try
@@ -35,7 +36,7 @@ Namespace AF_Checks
 
         Private Sub btnAddLine_Click(sender As Object, e As EventArgs) Handles btnAddLine.Click
             Grid.EndEdit()
-            Lines.Rows.Add("", "", "")
+            Lines.Rows.Add("", "", "", "")
             Grid.DataSource = Lines
         End Sub
 
@@ -51,6 +52,8 @@ Namespace AF_Checks
                                 bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim()).ExecuteScalar()) = 0 Then
                     Return $"Line {i + 1}: account {r("Account")} / {r("Subaccount")} is not an account of bank {bank}."
                 End If
+                Dim code As String = AF_OCAS_Exp.frmBoldCodeExpenditure.CodeProblem(Authorization, i + 1, r("Code").ToString().Trim())
+                If code <> "" Then Return code
             Next
             Return ""
         End Function
@@ -74,8 +77,8 @@ Namespace AF_Checks
                         bank, Authorization.FiscalYear, number, Authorization.AppliedDate, total, cboVendor.SelectedValue, cboVendor.Text).ExecuteNonQuery()
                     Dim key As Integer = CInt(Command(cn, "SELECT CHKS_AUTOINC_KEY FROM CHKS_INFO WHERE BANK_ACCT_NUM = @p1 AND CHKS_NUM = @p2", bank, number).ExecuteScalar())
                     For Each r As DataRow In Lines.Rows
-                        Command(cn, "INSERT INTO CHKS_DETL (CHKS_AUTOINC_KEY, BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT) VALUES (@p1, @p2, @p3, @p4, @p5)",
-                            key, bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim(), CDec(r("Amount"))).ExecuteNonQuery()
+                        Command(cn, "INSERT INTO CHKS_DETL (CHKS_AUTOINC_KEY, BANK_ACCT_NUM, AF_ACCT_NUM, AS_ACCT_NUM, CKDT_AMOUNT, OCEX_CODE) VALUES (@p1, @p2, @p3, @p4, @p5, @p6)",
+                            key, bank, r("Account").ToString().Trim(), r("Subaccount").ToString().Trim(), CDec(r("Amount")), r("Code").ToString().Trim()).ExecuteNonQuery()
                     Next
                     Lines.Rows.Clear()
                     Grid.DataSource = Lines

@@ -6,7 +6,8 @@ Namespace AF_PurchaseOrders2
     ''' Issue Purchase Orders: a purchase order to a vendor (PURC_INFO: next number, vendor, applied
     ''' date, status open) and its open lines (PURC_DETL: account, subaccount, description, amount),
     ''' the encumbrance the month and year figures read; the lines also add to the subaccounts' and
-    ''' accounts' encumbered totals. Lists this year's purchase orders.
+    ''' accounts' encumbered totals. Each line's OCAS expenditure code must be one the user may use.
+    ''' Lists this year's purchase orders.
     ''' </summary>
     Public Class frmIssuePurchaseOrders
         Inherits frmDocument
@@ -21,8 +22,8 @@ Namespace AF_PurchaseOrders2
             cboParty.DropDownStyle = ComboBoxStyle.DropDownList
             TableName = "PURC_DETL"
             KeyColumn = "PODT_AUTOINC_KEY"
-            Columns = {"AF_ACCT_NUM", "AS_ACCT_NUM", "PODT_DESCR", "PODT_AMOUNT"}
-            Captions = {"Account", "Subaccount", "Description", "Amount"}
+            Columns = {"AF_ACCT_NUM", "AS_ACCT_NUM", "PODT_DESCR", "PODT_AMOUNT", "OCEX_CODE"}
+            Captions = {"Account", "Subaccount", "Description", "Amount", "Code"}
             Required = {"AF_ACCT_NUM", "AS_ACCT_NUM", "PODT_AMOUNT"}
             Defaults("PODT_STATUS") = "O"
             HeaderTable = "PURC_INFO"
@@ -56,6 +57,11 @@ Namespace AF_PurchaseOrders2
 
         Protected Overrides Function Party() As String
             Return If(cboParty.SelectedIndex < 0, "", Vendors(cboParty.SelectedIndex))
+        End Function
+
+        Protected Overrides Function Validate(r As DataRow) As String
+            Dim problem As String = MyBase.Validate(r)
+            Return If(problem <> "", problem, AF_OCAS_Exp.frmBoldCodeExpenditure.CodeProblem(Authorization, Rows.Rows.IndexOf(r) + 1, CStr(r("OCEX_CODE")).Trim()))
         End Function
     End Class
 End Namespace

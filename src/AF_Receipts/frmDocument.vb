@@ -66,6 +66,7 @@ Namespace AF_Receipts
                 Return False
             End If
             If Not InTransaction(Me, Authorization.ConnectionString, Sub(tx) Write(tx, lines)) Then Return False
+            cboParty.SelectedIndex = -1
             cboParty.Text = ""
             ReloadRows()
             Return True

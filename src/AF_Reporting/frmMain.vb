@@ -5,8 +5,9 @@ Imports Activity
 Namespace AF_Reporting
     ''' <summary>
     ''' Activity Fund Reporting: the month and year summaries of a bank account under the school
-    ''' heading. The bank account and month last shown are kept for the user and chosen again at
-    ''' the next opening.
+    ''' heading. A closed month shows the balances its BANK_HISTORY row holds, and an earlier fiscal
+    ''' year begins with the balance its ACCT_HISTORY rows hold. The bank account and month last
+    ''' shown are kept for the user and chosen again at the next opening.
     ''' </summary>
     Public Class frmMain
 
@@ -60,11 +61,24 @@ Namespace AF_Reporting
             Dim period As Integer = (cboMonth.SelectedIndex + 6) Mod 12 + 1
             Dim m As New MTDSummary(Authorization, bank, fy, period)
             Dim y As New YTDSummary(Authorization, bank, fy)
+            Dim begMonth As Decimal = m.AccountBegMonthBalance, endMonth As Decimal = m.EndingBalance, begYear As Decimal = y.AccountBegYearBalance
+            Dim closed As DataTable = AF_Master.Data.Query(Authorization.ConnectionString,
+                "SELECT BHST_BEG_BALANCE, BHST_CUR_BALANCE FROM BANK_HISTORY WHERE BANK_ACCT_NUM = @p1 AND BHST_FISYR = @p2 AND BHST_CURRENT_MONTH = @p3", bank, fy, period)
+            If closed.Rows.Count > 0 Then
+                begMonth = CDec(closed.Rows(0)(0))
+                endMonth = CDec(closed.Rows(0)(1))
+            End If
+            If fy < Authorization.FiscalYear Then
+                Dim history As Object = AF_Master.Data.Query(Authorization.ConnectionString,
+                    "SELECT SUM(AHST_BEG_YEAR_BALANCE) FROM ACCT_HISTORY WHERE BANK_ACCT_NUM = @p1 AND AHST_FISYR = @p2 AND AHST_CURRENT_MONTH = " &
+                    "(SELECT MIN(AHST_CURRENT_MONTH) FROM ACCT_HISTORY WHERE BANK_ACCT_NUM = @p1 AND AHST_FISYR = @p2)", bank, fy).Rows(0)(0)
+                If Not IsDBNull(history) Then begYear = CDec(history)
+            End If
             Dim table As New DataTable()
             table.Columns.Add("Item", GetType(String))
             table.Columns.Add(m.BeginningDate.ToString("MMMM yyyy"), GetType(Decimal))
             table.Columns.Add("Fiscal Year " & fy, GetType(Decimal))
-            table.Rows.Add("Beginning balance", m.AccountBegMonthBalance, y.AccountBegYearBalance)
+            table.Rows.Add("Beginning balance", begMonth, begYear)
             table.Rows.Add("Receipts", m.ReceiptsIssuedBalance, y.ReceiptsIssuedBalance)
             table.Rows.Add("Checks", m.ChecksIssuedBalance, y.ChecksIssuedBalance)
             table.Rows.Add("Expense adjustments", m.AdjustExpenseBalance, y.AdjustExpenseBalance)
@@ -74,7 +88,7 @@ Namespace AF_Reporting
             table.Rows.Add("NSF", m.AdjustNSFBalance, y.AdjustNSFBalance)
             table.Rows.Add("Void checks", m.VoidChecksBalance, y.VoidChecksBalance)
             table.Rows.Add("Void receipts", m.VoidReceiptsBalance, y.VoidReceiptsBalance)
-            table.Rows.Add("Ending balance", m.EndingBalance, y.EndingBalance)
+            table.Rows.Add("Ending balance", endMonth, y.EndingBalance - y.AccountBegYearBalance + begYear)
             table.Rows.Add("Encumbrances", m.EncumbranceBalance, y.EncumbranceBalance)
             table.Rows.Add("Outstanding checks", m.ChecksOutstanding, y.ChecksOutstanding)
             table.Rows.Add("Outstanding checks, earlier years", m.ChecksOutstandingPrior, y.ChecksOutstandingPrior)

@@ -3,7 +3,8 @@ Imports System.Data.SqlClient
 Namespace AF_Reporting
     ''' <summary>
     ''' Activity Fund Search: lists the checks, receipts, purchase orders and adjustments whose
-    ''' number or name contains the text typed, or whose amount equals it.
+    ''' number or name contains the text typed, or whose amount equals it whatever its sign (an
+    ''' expense or NSF adjustment is stored negative).
     ''' </summary>
     Public Class frmSearch
 
@@ -33,7 +34,7 @@ Namespace AF_Reporting
                         "UNION ALL SELECT 'Purchase order', p.PO_NUM, p.PO_APPLIED_DATE, ISNULL((SELECT MAX(v.VEND_NAME) FROM VEND_INFO v WHERE v.VEND_NUMBER = p.VEND_NUMBER), ''), " &
                         "(SELECT ISNULL(SUM(d.PODT_AMOUNT), 0) FROM PURC_DETL d WHERE d.BANK_ACCT_NUM = p.BANK_ACCT_NUM AND d.PO_FISYR = p.PO_FISYR AND d.PO_NUM = p.PO_NUM), p.BANK_ACCT_NUM, p.PO_FISYR FROM PURC_INFO p " &
                         "UNION ALL SELECT 'Adjustment', CAST(TRAN_AUTOINC_KEY AS varchar(8)), TRAN_APPLIED_DATE, TRAN_DESCR, TRAN_AMT, BANK_ACCT_NUM, TRAN_FISYR FROM TRANSACTIONS" &
-                        ") x WHERE x.DocNumber LIKE @p1 OR x.DocName LIKE @p1" & If(IsNumeric(text), " OR x.Amount = @p2", "") & " ORDER BY x.DocDate, x.Kind", cn)
+                        ") x WHERE x.DocNumber LIKE @p1 OR x.DocName LIKE @p1" & If(IsNumeric(text), " OR ABS(x.Amount) = ABS(@p2)", "") & " ORDER BY x.DocDate, x.Kind", cn)
                         da.SelectCommand.Parameters.AddWithValue("@p1", "%" & text & "%")
                         If IsNumeric(text) Then da.SelectCommand.Parameters.AddWithValue("@p2", CDec(text))
                         da.Fill(found)

@@ -6,7 +6,8 @@ Namespace AF_Requisitions
     ''' Issue Requisitions: the signed-in user's requisitions of this fiscal year, and a new one with
     ''' its lines. Issue writes REQ_INFO (next number of the year, the applied date) and its REQ_DETL
     ''' lines, and queues it to every approver (a REQ_QUEUE row each, level 0, not approved): the rows
-    ''' the main menu's requisition panels count.
+    ''' the main menu's requisition panels count. Each line carries an OCAS expenditure code that the
+    ''' user may use.
     ''' </summary>
     Public Class frmReqIssue
 
@@ -16,7 +17,7 @@ Namespace AF_Requisitions
         Private ReadOnly _Authorization As AF_Master.Authorization
         Private _Banks As DataTable
         Private _Vendors As DataTable
-        ''' <summary>The new requisition's lines as typed: account, subaccount, quantity, unit price, description.</summary>
+        ''' <summary>The new requisition's lines as typed: account, subaccount, quantity, unit price, description, code.</summary>
         Friend Lines As DataTable
 
         Public Sub New(authorization As AF_Master.Authorization)
@@ -51,21 +52,21 @@ Namespace AF_Requisitions
 
         Private Sub NewLines()
             Lines = New DataTable("Lines")
-            For Each name As String In {"Account", "Subaccount", "Quantity", "Unit Price", "Description"}
+            For Each name As String In {"Account", "Subaccount", "Quantity", "Unit Price", "Description", "Code"}
                 Lines.Columns.Add(name, GetType(String))
             Next
-            Lines.Rows.Add("", "", "1", "", "")
+            Lines.Rows.Add("", "", "1", "", "", "")
             gridLines.DataSource = Lines
             txtDescr.Clear()
         End Sub
 
         Private Sub btnAddLine_Click(sender As Object, e As EventArgs) Handles btnAddLine.Click
-            Lines.Rows.Add("", "", "1", "", "")
+            Lines.Rows.Add("", "", "1", "", "", "")
         End Sub
 
         ''' <summary>The lines that hold anything, or a message saying what is wrong with them.</summary>
         Private Function CheckLines(bank As String, ByRef problem As String) As List(Of DataRow)
-            Dim filled As List(Of DataRow) = Lines.Rows.Cast(Of DataRow).Where(Function(r) {0, 1, 3, 4}.Any(Function(c) CStr(r(c)).Trim() <> "")).ToList()
+            Dim filled As List(Of DataRow) = Lines.Rows.Cast(Of DataRow).Where(Function(r) {0, 1, 3, 4, 5}.Any(Function(c) CStr(r(c)).Trim() <> "")).ToList()
             If filled.Count = 0 Then problem = "Enter at least one line."
             For Each r As DataRow In filled
                 Dim n As Integer = Lines.Rows.IndexOf(r) + 1
@@ -78,6 +79,8 @@ Namespace AF_Requisitions
                 ElseIf CInt(Query(_Authorization.ConnectionString, "SELECT COUNT(*) FROM Acct_Sub WHERE bank_acct_num = @p1 AND af_acct_num = @p2 AND as_acct_num = @p3",
                                  bank, CStr(r(0)).Trim(), CStr(r(1)).Trim()).Rows(0)(0)) = 0 Then
                     problem = $"Line {n}: account {CStr(r(0)).Trim()}-{CStr(r(1)).Trim()} is not an account of bank account {bank}."
+                Else
+                    problem = AF_OCAS_Exp.frmBoldCodeExpenditure.CodeProblem(_Authorization, n, CStr(r(5)).Trim())
                 End If
                 If problem <> "" Then Exit For
             Next
@@ -108,8 +111,8 @@ Namespace AF_Requisitions
                                     txtDescr.Text.Trim(), .Privilege.UserKey, .AppliedDate, Environment.MachineName).ExecuteNonQuery()
                             Dim key As Integer = CInt(Command(tx, "SELECT req_autoinc_key FROM Req_Info WHERE req_fisyr = @p1 AND req_num = @p2", .FiscalYear, number).ExecuteScalar())
                             For Each r As DataRow In filled
-                                Command(tx, "INSERT INTO Req_Detl (req_autoinc_key, af_acct_num, as_acct_num, rqdt_qty, rqdt_unitp, rqdt_descr, ocex_code) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, '')",
-                                        key, CStr(r(0)).Trim(), CStr(r(1)).Trim(), CInt(r(2)), CDec(r(3)), CStr(r(4)).Trim()).ExecuteNonQuery()
+                                Command(tx, "INSERT INTO Req_Detl (req_autoinc_key, af_acct_num, as_acct_num, rqdt_qty, rqdt_unitp, rqdt_descr, ocex_code) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7)",
+                                        key, CStr(r(0)).Trim(), CStr(r(1)).Trim(), CInt(r(2)), CDec(r(3)), CStr(r(4)).Trim(), CStr(r(5)).Trim()).ExecuteNonQuery()
                             Next
                             Command(tx, "INSERT INTO Req_Queue (req_autoinc_key, rapv_autoinc_key, rque_type, rque_level, rque_approved) " &
                                         "SELECT @p1, rapv_autoinc_key, rapv_type, 0, 0 FROM Req_Approver WHERE rapv_status <> 'D'", key).ExecuteNonQuery()

@@ -179,7 +179,7 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>A DataTable (or Nothing): the columns are rebuilt from it, with the column names as
         ''' captions, and Rows.Count becomes 1 + its rows, straight away. Rows added to the table later
-        ''' are shown as they come; other changes made to the table in code show on the next binding.</summary>
+        ''' and values changed in its rows are shown as they come; rows removed show on the next binding.</summary>
         Public Shadows Property DataSource As Object
             Get
                 Return m_Table
@@ -267,9 +267,16 @@ Namespace C1.Win.C1FlexGrid
             Next
         End Sub
 
-        ' A row added to the bound DataTable is shown at once.
+        ' A row added to the bound DataTable, or a value changed in a bound row, is shown at once.
         Private Sub m_Table_RowChanged(sender As Object, e As DataRowChangeEventArgs) Handles m_Table.RowChanged
             If e.Action = DataRowAction.Add Then MyBase.Rows(MyBase.Rows.Add(e.Row.ItemArray)).Tag = e.Row
+            If e.Action <> DataRowAction.Change Then Return
+            For Each r As DataGridViewRow In MyBase.Rows
+                If r.Tag IsNot e.Row Then Continue For
+                For c As Integer = 0 To r.Cells.Count - 1
+                    If Not Equals(r.Cells(c).Value, e.Row(c)) Then r.Cells(c).Value = e.Row(c)
+                Next
+            Next
         End Sub
 
         ' A user's edit (or SetData) goes back to the bound DataRow.
