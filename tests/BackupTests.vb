@@ -77,6 +77,23 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub UpdateScriptsOfThisSiteAreRunAndOtherSitesScriptsLeft()
+        LandaDor.Main.Authorization = Auth
+        Dim script = Function(site As String) Path.Combine(Application.StartupPath, $"Query_Prod-1_Inst-{CInt(Auth.SchoolNumber)}_Site-{site}_1.txt")
+        File.WriteAllText(script(CInt(Auth.SiteNumber)), "UPDATE BANK_INFO SET BANK_NAME = 'This site'")
+        File.WriteAllText(script(CInt(Auth.SiteNumber) & "2"), "UPDATE BANK_INFO SET BANK_NAME = 'Other site'")
+        Try
+            Dim update As New UpdateClass(UpdateClass.UpdateStep.CheckForScripts)
+            update.StartStep()
+            Assert.False(File.Exists(script(CInt(Auth.SiteNumber))))
+            Assert.True(File.Exists(script(CInt(Auth.SiteNumber) & "2")))
+            Assert.Equal("This site", Scalar("SELECT BANK_NAME FROM BANK_INFO"))
+        Finally
+            File.Delete(script(CInt(Auth.SiteNumber) & "2"))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub QueryToolShowsAQuerysRowsTheTablesAndTheDatabases()
         Using frm As New frmSQLServerAdministrator
             frm.Show()
@@ -109,19 +126,33 @@ Public Class BackupTests
         IO.File.WriteAllLines(file, {"12-345.6|Acme Supply|1 Main St|||Springfield, IL 62701|5551234567|TRUE",
                                      "too|few|fields",
                                      "98765|Best Books|2 Oak Ave|Suite 4||Dover, DE 19901|555-0100|FALSE"})
-        Scalar("INSERT INTO Vend_Info (vend_number, vend_name) VALUES ('00007', 'FIRST VENDOR')")
         Using frm As New frmSQLServerAdministrator
             Dim import = Function(name As String) GetType(frmSQLServerAdministrator).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim vendors = CType(import("GetVendorsFromVendorCSV").Invoke(frm, {file}), List(Of frmSQLServerAdministrator.VendorImport))
             Assert.Equal({"ACME SUPPLY", "BEST BOOKS"}, vendors.Select(Function(v) v.VendorName))
             Dim acme = vendors(0)
             Assert.Equal({"12345.6", "Springfield", "IL", "62701", "(555) 123-4567", "Y"}, {acme.TaxID, acme.City, acme.State, acme.ZipCode, acme.Phone, acme.Is1099Vendor})
-            For Each v In vendors
-                import("AddVendor").Invoke(frm, {v})
-            Next
+            ' The first vendor of an empty table is number 1; later ones follow the highest number.
+            import("AddVendor").Invoke(frm, {acme})
+            Assert.Equal("00001", Scalar("SELECT vend_number FROM Vend_Info WHERE vend_name = 'ACME SUPPLY'"))
+            Scalar("INSERT INTO Vend_Info (vend_number, vend_name) VALUES ('00007', 'FIRST VENDOR')")
+            import("AddVendor").Invoke(frm, {vendors(1)})
         End Using
-        Assert.Equal("00009", Scalar("SELECT vend_number FROM Vend_Info WHERE vend_name = 'BEST BOOKS'"))
-        Assert.Equal("Dover", Scalar("SELECT vend_city FROM Vend_Info WHERE vend_number = '00009'"))
+        Assert.Equal("00008", Scalar("SELECT vend_number FROM Vend_Info WHERE vend_name = 'BEST BOOKS'"))
+        Assert.Equal("Dover", Scalar("SELECT vend_city FROM Vend_Info WHERE vend_number = '00008'"))
+        ' Opened again and cancelled, the file dialog imports nothing, though it still holds the file chosen before.
+        Using frm As New frmSQLServerAdministrator, t As New Timer With {.Interval = 200}
+            frm.Show()
+            frm.Com1Open.FileName = file
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+                                       f.DialogResult = DialogResult.Cancel
+                                   Next
+                               End Sub
+            t.Start()
+            Answer(Sub() frm.btnImportVendors.PerformClick())
+        End Using
+        Assert.Equal(3, CInt(Scalar("SELECT COUNT(*) FROM Vend_Info")))
     End Sub
 
 End Class

@@ -179,9 +179,21 @@ Public Class CloseoutTests
         End Using
         auth = SignIn("T_CLOSE")
         Assert.Equal(#6/30/2027#, auth.AppliedDate)
-        Using form As New AF_Reconciliation.frmYearlyCloseout(auth)
-            Dim said As List(Of String) = CloseOut(form, DialogResult.Yes)
-            Assert.True(form.HasClosedOut, String.Join(" | ", said))
+        ' From the main menu, as a user closes the year: the close-out screen is a dialog, and once it has
+        ' closed the year the menus are locked.
+        LandaDor.Main.Authorization = auth
+        Dim menu As LandaDor.frmMain = Nothing
+        Answer(Sub() menu = New LandaDor.frmMain())
+        Using menu
+            Using t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       Dim form = Application.OpenForms.OfType(Of AF_Reconciliation.frmYearlyCloseout)().FirstOrDefault()
+                                       If form IsNot Nothing AndAlso form.Visible Then t.Stop() : form.btnCloseOut.PerformClick()
+                                   End Sub
+                t.Start()
+                Dim said As List(Of String) = Answer(Sub() menu.YearlyCloseOutToolStripMenuItem.PerformClick(), DialogResult.Yes)
+                Assert.False(menu.CloseOutProcessingToolStripMenuItem.Enabled, String.Join(" | ", said))
+            End Using
         End Using
         auth = SignIn("T_CLOSE")
         Assert.Equal(#7/1/2027#, auth.AppliedDate)

@@ -45,6 +45,9 @@ Public Class DatabaseTests
         Dim account As New MTDAccount(Auth, Bank, Auth.FiscalYear, Auth.AppliedMonth, "0002", "001")
         Assert.Equal("Student Clubs", account.AccountName.Trim())
         Assert.Equal(500D, account.SubacctEndingBalance)
+        ' Without a subaccount given, the lowest open one is taken; an account with none has no subaccount figures.
+        Assert.Equal(500D, New MTDAccount(Auth, Bank, Auth.FiscalYear, Auth.AppliedMonth, "0002").SubacctEndingBalance)
+        Assert.Equal(0D, New MTDAccount(Auth, Bank, Auth.FiscalYear, Auth.AppliedMonth, "0009").SubacctEndingBalance)
         Assert.Equal(500D, New YTDAccount(Auth, Bank, Auth.FiscalYear, "0002", "001").AccountEndingBalance)
         Assert.Equal("I001", New School(Auth).DistrictId.Trim())
     End Sub

@@ -181,8 +181,10 @@ Public Class MTDAccount
                 command.Parameters.AddWithValue("@p2", AccountNumber)
 
                 ' The scalar is converted to String implicitly. SubacctNumber later parses this
-                ' value and pads it to three digits.
-                p_SubaccountNumber = command.ExecuteScalar
+                ' value and pads it to three digits. With no open subaccount MIN gives NULL, and
+                ' "0" stands in, which no subaccount row matches, so the subaccount figures stay 0.
+                Dim subaccount As Object = command.ExecuteScalar
+                p_SubaccountNumber = If(IsDBNull(subaccount), "0", subaccount)
             End Using
         End Using
 

@@ -163,7 +163,7 @@ Namespace LandaDor
 
         Using Cn As New SqlConnection(ConnectionStringGlobal)
 
-          SSQL = "SELECT COUNT(*) FROM Eds_Requests"
+          SSQL = "SELECT COUNT(*) FROM Eds_Requests WHERE schi_id_num = @p1 AND schi_site_id = @p2 AND eds_autoinc_key = @p3"
 
           If Cn.State = ConnectionState.Open Then Else Cn.Open()
           Using Cm As New SqlCommand(SSQL, Cn)
@@ -175,11 +175,11 @@ Namespace LandaDor
 
           WriteLogEntry(My.Resources.BackupListener, MCONTROL, "InitiateGlobal()", String.Format("Global Request Table Count = {0}.", iCount.ToString))
 
-          ' Leaves the table empty when more than one row exists, so the key read below is 0 and a
-          ' single fresh row is inserted.
+          ' Leaves no row of this school, site and catalog when it has more than one, so the key read
+          ' below is 0 and a single fresh row is inserted. Other schools' rows are kept.
           If iCount > 1 Then
 
-            SSQL = "DELETE FROM Eds_Requests"
+            SSQL = "DELETE FROM Eds_Requests WHERE schi_id_num = @p1 AND schi_site_id = @p2 AND eds_autoinc_key = @p3"
 
             If Cn.State = ConnectionState.Open Then Else Cn.Open()
             Using Cm As New SqlCommand(SSQL, Cn)
@@ -193,10 +193,13 @@ Namespace LandaDor
 
           End If
 
-          SSQL = "SELECT edrq_autoinc_key FROM Eds_Requests"
+          SSQL = "SELECT edrq_autoinc_key FROM Eds_Requests WHERE schi_id_num = @p1 AND schi_site_id = @p2 AND eds_autoinc_key = @p3"
 
           If Cn.State = ConnectionState.Open Then Else Cn.Open()
           Using Cm As New SqlCommand(SSQL, Cn)
+            Cm.Parameters.AddWithValue("@p1", SchoolNumber)
+            Cm.Parameters.AddWithValue("@p2", SiteNumber)
+            Cm.Parameters.AddWithValue("@p3", GlobalCatalogKey)
             ' On an empty table ExecuteScalar returns Nothing and CInt turns it into 0, which
             ' selects the INSERT below.
             p1 = CInt(Cm.ExecuteScalar)
@@ -207,7 +210,7 @@ Namespace LandaDor
           If p1 = 0 Then
             SSQL = "INSERT INTO Eds_Requests (eds_autoinc_key, schi_id_num, schi_site_id, edrq_execute_daily, edrq_execute_monthly, edrq_execute_nightly, edrq_execute_offsite, edrq_execute_yearly) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)"
           Else
-            SSQL = "UPDATE Eds_Requests SET eds_autoinc_key = @p1, schi_id_num = @p2, schi_site_id = @p3, edrq_execute_daily = @p4, edrq_execute_monthly = @p5, edrq_execute_nightly = @p6, edrq_execute_offsite = @p7, edrq_execute_yearly = @p8, edrq_transdate = getdate()"
+            SSQL = "UPDATE Eds_Requests SET eds_autoinc_key = @p1, schi_id_num = @p2, schi_site_id = @p3, edrq_execute_daily = @p4, edrq_execute_monthly = @p5, edrq_execute_nightly = @p6, edrq_execute_offsite = @p7, edrq_execute_yearly = @p8, edrq_transdate = getdate() WHERE edrq_autoinc_key = @p9"
           End If
 
           If Cn.State = ConnectionState.Open Then Else Cn.Open()
@@ -220,6 +223,7 @@ Namespace LandaDor
             Cm.Parameters.AddWithValue("@p6", iBackupNightly)
             Cm.Parameters.AddWithValue("@p7", iBackupOffSite)
             Cm.Parameters.AddWithValue("@p8", iBackupYearly)
+            Cm.Parameters.AddWithValue("@p9", p1)
             Cm.ExecuteNonQuery()
           End Using
 
@@ -481,7 +485,7 @@ Namespace LandaDor
         Console.WriteLine("OnWorker: Progress returned = " & iPercent & " at > " & Now.ToString)
 
         ' Completed fires before the one-second sleep, so the loop ends one poll interval later.
-        If iPercent = 100 Then OnCompletedHandler(EventArgs.Empty)
+        If iPercent = 100 Then p_Completed = True : OnCompletedHandler(EventArgs.Empty)
         If iPercent = -1 Then ProgressValue = 0 : OnTimedOutHandler(EventArgs.Empty) : Exit Do
         If iPercent = -2 Then ProgressValue = 0 : OnServiceErrorHandler(EventArgs.Empty) : Exit Do
         Threading.Thread.Sleep(1000)
@@ -514,12 +518,16 @@ Namespace LandaDor
       If RequestID = 0 Then RequestID = RequestIDs.WorkstationBackup
 
       If eBackupType = BackupType.Offsite Then TimeOutSeconds = 300
+      TickCount = 0
+      p_Completed = False
 
       ' Only one of these paths runs, because the constructor turns off the global provider when
-      ' the service is enabled.
-      If ServiceEnabled = True Then InitiateService()
-      If ServiceEnabled = False And GlobalEnabled = True Then InitiateGlobal()
-      If ServiceEnabled = False And GlobalEnabled = False Then InitiateProduction(1)
+      ' the service is enabled. A request that could not be written is reported as a service error.
+      Dim bInitiated As Boolean
+      If ServiceEnabled = True Then bInitiated = InitiateService()
+      If ServiceEnabled = False And GlobalEnabled = True Then bInitiated = InitiateGlobal()
+      If ServiceEnabled = False And GlobalEnabled = False Then bInitiated = InitiateProduction(1)
+      If Not bInitiated Then OnServiceErrorHandler(EventArgs.Empty) : Exit Sub
 
       OnWorker()
 

@@ -31,14 +31,15 @@ Public Module Main
     ''' </remarks>
     Sub New()
         ' CloudEnabled is still False here, so the local logs folder is created, not the network
-        ' one. On failure the error is logged and shown, and the version entry below is skipped.
+        ' one. On failure the error is logged (where the logs folder exists) and shown, and the
+        ' version entry below is skipped.
         Try
             ''------------------------------------------------------------
             ''Ensure that all required directories are available...
             ''------------------------------------------------------------
             CreateDirectories()
         Catch ex As Exception
-            WriteLogEntry(My.Resources.MainModule, MCONTROL, "Sub New(A)", ex.Message)
+            If IO.Directory.Exists(LogDir) Then WriteLogEntry(My.Resources.MainModule, MCONTROL, "Sub New(A)", ex.Message)
             MsgBox(ex.Message,
                    CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle),
                    MSGTITLE)

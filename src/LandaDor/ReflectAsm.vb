@@ -78,6 +78,7 @@ Class ReflectAsm
             End With
 
         Catch ex As Exception
+            lst.EndUpdate()
             MsgBox(ex.Message)
         End Try
 

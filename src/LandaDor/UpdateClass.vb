@@ -155,8 +155,11 @@ Public Class UpdateClass
             'One by one, add the contents of the script into the list
             For Each scriptName In possibleScripts
                 If SiteNumberInt <> 50 Then
-                    Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
-                    finalList.Add(fullFilePath)
+                    ' The site number must end where the pattern's * begins, so site 1 takes no script of site 12.
+                    If Not Char.IsDigit(scriptName, fileName.Length - 5) Then
+                        Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
+                        finalList.Add(fullFilePath)
+                    End If
                 Else
                     If Not scriptName.Contains("Site") Then
                         Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
@@ -168,9 +171,10 @@ Public Class UpdateClass
 
             'Apply all of the scripts, one by one
             For Each script As String In finalList
-                scriptApply = ApplySQLScript(script)
+                Dim applied As Boolean = ApplySQLScript(script)
+                scriptApply = scriptApply And applied
                 File.Delete(script)
-                WriteLogEntry(parentModule, className, "GetScripts", $"Script applied({scriptApply}): " & script)
+                WriteLogEntry(parentModule, className, "GetScripts", $"Script applied({applied}): " & script)
             Next
 
             If Not scriptApply Then

@@ -385,7 +385,8 @@ Public Class frmInitialStartup
 
         Try
 
-            ' A locked file raises an exception here, and the catch below logs it.
+            ' A locked file raises an exception here, and the catch below logs it and passes it on
+            ' to Finish, which tells it.
             IO.Directory.CreateDirectory(XMLFilePath)
             datadictionary = New XmlTextWriter(XMLFilePath & XMLFile, System.Text.Encoding.UTF8)
             ' Passing True writes standalone="yes" in the XML declaration.
@@ -419,6 +420,7 @@ Public Class frmInitialStartup
 
         Catch ex As Exception
             WriteLogEntry(My.Resources.FrmLoginError, MCONTROL, "WriteXMLConfiguration(B)", ex.Message)
+            Throw
         End Try
 
         Return True

@@ -334,9 +334,9 @@ Partial Friend Class frmMain
             Me.Cursor = Cursors.WaitCursor
             frm = New AF_Reconciliation.frmYearlyCloseout(Authorization)
             Try
-                ' Show is modeless and returns at once, so HasClosedOut is read while the form is
-                ' still open.
-                frm.Show()
+                ' ShowDialog returns when the close-out screen closes, so HasClosedOut tells
+                ' whether the year was closed.
+                frm.ShowDialog()
                 If frm.HasClosedOut = True Then
                     Me.AccountInformationToolStripMenuItem.Enabled = False
                     Me.AdjustmentsToolStripMenuItem.Enabled = False
@@ -366,7 +366,7 @@ Partial Friend Class frmMain
                 Me.ChangeYourPasswordToolStripMenuItem.Enabled = False
                 Me.SystemToolStripMenuItem.Enabled = False
             Finally
-                ' This drops only the local reference. The yearly close-out form stays open.
+                ' This drops only the local reference.
                 frm = Nothing
             End Try
         Catch ex As System.Exception

@@ -462,6 +462,7 @@ Partial Friend Class frmMain
             dbrepair = New LandaDor.frmDBRepair(Authorization)
             ' The main menu is blocked here until the repair form closes.
             dbrepair.ShowDialog()
+            dbrepair.Dispose()
         Catch excp As Exception
             MsgBox(excp.Message, MsgBoxStyle.Exclamation, MSGTITLE)
         End Try
@@ -483,10 +484,8 @@ Partial Friend Class frmMain
             ' BackupType.Daily selects the workstation backup. The remote menu item passes
             ' BackupType.Offsite to the same form.
             OffsiteBackup = New frmOffsiteBackup(BackupType.Daily)
-            ' Only an OK result disposes the backup form here.
-            If OffsiteBackup.ShowDialog() = DialogResult.OK Then
-                OffsiteBackup.Dispose()
-            End If
+            OffsiteBackup.ShowDialog()
+            OffsiteBackup.Dispose()
         Catch excp As Exception
             MsgBox(excp.Message, MsgBoxStyle.Exclamation, MSGTITLE)
         Finally
@@ -529,9 +528,8 @@ Partial Friend Class frmMain
             Timer2.Enabled = False
             Timer3.Enabled = False
             OffsiteBackup = New frmOffsiteBackup(BackupType.Offsite)
-            If OffsiteBackup.ShowDialog() = DialogResult.OK Then
-                OffsiteBackup.Dispose()
-            End If
+            OffsiteBackup.ShowDialog()
+            OffsiteBackup.Dispose()
         Catch excp As Exception
             MsgBox(excp.Message, MsgBoxStyle.Exclamation, MSGTITLE)
         Finally

@@ -115,6 +115,8 @@ Partial Class frmMain
                 'exception occurred - turn off this function
                 UseRequisitions = False
                 DisplayError("CheckForRequisitions", exception.Message)
+                PanelApprovers.Visible = False
+                Exit Sub
             Finally
                 sqlCmd.Dispose()
                 cn.Close()

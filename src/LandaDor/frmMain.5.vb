@@ -696,29 +696,30 @@ Partial Friend Class frmMain
 
         If File.Exists(XMLInteropFilePath) Then
             Try
-                Dim xmlTextReader As XmlTextReader = New XmlTextReader(XMLInteropFilePath)
-                While xmlTextReader.Read
+                Using xmlTextReader As XmlTextReader = New XmlTextReader(XMLInteropFilePath)
+                    While xmlTextReader.Read
 
-                    Select Case xmlTextReader.NodeType
-                        Case XmlNodeType.Element
-                            If xmlTextReader.Name = "Mutex" Then
-                                iDepth += 1
-                                bMutex = True
-                            Else
-                                bMutex = False
-                            End If
-                        Case XmlNodeType.Text
-                            If iDepth = 2 And bMutex = True Then
-                                ' The text is converted to Integer implicitly; non-numeric text
-                                ' throws and lands in the Catch, which resets the day to 0 and
-                                ' marks the file absent.
-                                LocalXMLDay = xmlTextReader.Value
-                            End If
-                        Case XmlNodeType.EndElement
-                    End Select
+                        Select Case xmlTextReader.NodeType
+                            Case XmlNodeType.Element
+                                If xmlTextReader.Name = "Mutex" Then
+                                    iDepth += 1
+                                    bMutex = True
+                                Else
+                                    bMutex = False
+                                End If
+                            Case XmlNodeType.Text
+                                If iDepth = 2 And bMutex = True Then
+                                    ' The text is converted to Integer implicitly; non-numeric text
+                                    ' throws and lands in the Catch, which resets the day to 0 and
+                                    ' marks the file absent.
+                                    LocalXMLDay = xmlTextReader.Value
+                                End If
+                            Case XmlNodeType.EndElement
+                        End Select
 
-                End While
-                xmlTextReader.Close()
+                    End While
+                    xmlTextReader.Close()
+                End Using
                 XMLInteropExists = True
             Catch
                 LocalXMLDay = 0

@@ -71,6 +71,8 @@ Public Class frmOffsiteBackup
 		RemoveHandler listener.ProgressChanged, AddressOf Listener_ProgressChanged
 		RemoveHandler listener.TimedOut, AddressOf Listener_TimedOut
 
+		' A request that threw in the worker is logged and shown as a service error.
+		If e.Error IsNot Nothing Then WriteLogEntry(My.Resources.FrmOffsiteBackupError, MCONTROL, "DoWork()", e.Error.Message) : ServiceError = True
 		' Success is handled first. OnBackupCompleted closes the form.
 		If BackupCompleted Then OnBackupCompleted()
 		If BackupTimedOut = True Or ServiceError = True Then OnBackupIssue()

@@ -177,7 +177,7 @@ Partial Public Class frmProcess
                     VoidChkAIKey = CInt(.Rows(X).Item(0))
 
                     ChkAIKey = CInt(.Rows(X).Item(1))
-                    VoidChkRemarks = CStr(.Rows(X).Item(5))
+                    VoidChkRemarks = .Rows(X).Item(5).ToString()
                     VoidChkUser = CStr(.Rows(X).Item(6))
                     VoidChkLPDate = CDate(.Rows(X).Item(7))
                     VoidChkTDate = CDate(.Rows(X).Item(8))
@@ -303,8 +303,6 @@ FinishUpdate:
         Me.ProcessName = "UPDATE ACCOUNTS VIA EXPENSE/REVENUE VOIDS"
         Me.VersionNumber = eversionnumber
         Me.SetStartProcess()
-
-        Stop
 
         'Step 1: Process all check void adjustments for Expense and Revenue
         Dim VoidDescr As String

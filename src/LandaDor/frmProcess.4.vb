@@ -554,6 +554,7 @@ Partial Public Class frmProcess
                         End If
 
                     End With
+                    cn.Close()
 
                 Next
             End With

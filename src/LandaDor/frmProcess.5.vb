@@ -223,6 +223,7 @@ Partial Public Class frmProcess
 				strSql = "ALTER TABLE chks_info ADD CHKS_MULTI_PO smallint not null default 0; " & _
 						 "ALTER TABLE chks_detl ADD PO_AUTOINC_KEY int not null default 0; " & _
 						 "ALTER TABLE voidcheck ADD CHKS_AUTOINC_KEY int not null default 0"
+				cn.Close()
 				cn = New SqlConnection(ConnectionString)
 				cm = New SqlCommand(strSql, cn)
 				cn.Open()
@@ -440,42 +441,42 @@ Partial Public Class frmProcess
 		' Repopulate school_info and shipping
 		Try
 			With GridWrk
-				' Row 0 of the FlexGrid is its header row, so row 1 holds the first school
-				' fetched; iRow is never advanced.
-				Dim iRow As Integer = 1
 				' With no column list, the identity column is skipped and the values fill
 				' SCHI_ID_NUM through SCHI_DATETIME in table order, so @p1 takes grid column 0
 				' (schi_id_num) and @p21 takes column 20 (schi_datetime). A column added to
 				' SCHOOL_INFO would shift this mapping.
 				strSql = "INSERT INTO school_info VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17, @p18, @p19, @p20, @p21)"
 				cn = New SqlConnection(ConnectionString)
-				cm = New SqlCommand(strSql, cn)
-				cm.Parameters.AddWithValue("@p1", .GetData(iRow, 0))
-				cm.Parameters.AddWithValue("@p2", .GetData(iRow, 1))
-				cm.Parameters.AddWithValue("@p3", .GetData(iRow, 2))
-				cm.Parameters.AddWithValue("@p4", .GetData(iRow, 3))
-				cm.Parameters.AddWithValue("@p5", .GetData(iRow, 4))
-				cm.Parameters.AddWithValue("@p6", .GetData(iRow, 5))
-				cm.Parameters.AddWithValue("@p7", .GetData(iRow, 6))
-				cm.Parameters.AddWithValue("@p8", .GetData(iRow, 7))
-				cm.Parameters.AddWithValue("@p9", .GetData(iRow, 8))
-				cm.Parameters.AddWithValue("@p10", .GetData(iRow, 9))
-				cm.Parameters.AddWithValue("@p11", .GetData(iRow, 10))
-				cm.Parameters.AddWithValue("@p12", .GetData(iRow, 11))
-				cm.Parameters.AddWithValue("@p13", .GetData(iRow, 12))
-				cm.Parameters.AddWithValue("@p14", .GetData(iRow, 13))
-				cm.Parameters.AddWithValue("@p15", .GetData(iRow, 14))
-				cm.Parameters.AddWithValue("@p16", .GetData(iRow, 15))
-				cm.Parameters.AddWithValue("@p17", .GetData(iRow, 16))
-				cm.Parameters.AddWithValue("@p18", .GetData(iRow, 17))
-				cm.Parameters.AddWithValue("@p19", .GetData(iRow, 18))
-				' SCHI_TRANSDATE is set to the current time rather than copied from grid column
-				' 19.
-				cm.Parameters.AddWithValue("@p20", Now)
-				cm.Parameters.AddWithValue("@p21", .GetData(iRow, 20))
-
 				cn.Open()
-				iRetVal = cm.ExecuteNonQuery
+				' Row 0 of the FlexGrid is its header row, so the schools fetched are rows 1 on.
+				For iRow As Integer = 1 To .Rows.Count - 1
+					cm = New SqlCommand(strSql, cn)
+					cm.Parameters.AddWithValue("@p1", .GetData(iRow, 0))
+					cm.Parameters.AddWithValue("@p2", .GetData(iRow, 1))
+					cm.Parameters.AddWithValue("@p3", .GetData(iRow, 2))
+					cm.Parameters.AddWithValue("@p4", .GetData(iRow, 3))
+					cm.Parameters.AddWithValue("@p5", .GetData(iRow, 4))
+					cm.Parameters.AddWithValue("@p6", .GetData(iRow, 5))
+					cm.Parameters.AddWithValue("@p7", .GetData(iRow, 6))
+					cm.Parameters.AddWithValue("@p8", .GetData(iRow, 7))
+					cm.Parameters.AddWithValue("@p9", .GetData(iRow, 8))
+					cm.Parameters.AddWithValue("@p10", .GetData(iRow, 9))
+					cm.Parameters.AddWithValue("@p11", .GetData(iRow, 10))
+					cm.Parameters.AddWithValue("@p12", .GetData(iRow, 11))
+					cm.Parameters.AddWithValue("@p13", .GetData(iRow, 12))
+					cm.Parameters.AddWithValue("@p14", .GetData(iRow, 13))
+					cm.Parameters.AddWithValue("@p15", .GetData(iRow, 14))
+					cm.Parameters.AddWithValue("@p16", .GetData(iRow, 15))
+					cm.Parameters.AddWithValue("@p17", .GetData(iRow, 16))
+					cm.Parameters.AddWithValue("@p18", .GetData(iRow, 17))
+					cm.Parameters.AddWithValue("@p19", .GetData(iRow, 18))
+					' SCHI_TRANSDATE is set to the current time rather than copied from grid column
+					' 19.
+					cm.Parameters.AddWithValue("@p20", Now)
+					cm.Parameters.AddWithValue("@p21", .GetData(iRow, 20))
+
+					iRetVal = cm.ExecuteNonQuery
+				Next
 
 			End With
 
@@ -485,29 +486,31 @@ Partial Public Class frmProcess
 			cn.Close()
 		End Try
 
-		' Repopulate shipping table
+		' Repopulate shipping table (from the first school, where there is one)
 		Try
 			With GridWrk
 				Dim iRow As Integer = 1
-				strSql = "INSERT INTO shipping VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11)"
-				cn = New SqlConnection(ConnectionString)
-				cm = New SqlCommand(strSql, cn)
-				' SHIPPING is seeded from the same school row: its name and address come from grid
-				' columns 2 to 9, and it is marked with SHIP_DEFAULT = 1.
-				cm.Parameters.AddWithValue("@p1", .GetData(iRow, 2))			' SHIP_NAME
-				cm.Parameters.AddWithValue("@p2", 1)							' SHIP_DEFAULT
-				cm.Parameters.AddWithValue("@p3", .GetData(iRow, 3))			' SHIP_ADDR1
-				cm.Parameters.AddWithValue("@p4", .GetData(iRow, 4))			' SHIP_ADDR2
-				cm.Parameters.AddWithValue("@p5", .GetData(iRow, 5))			' SHIP_ADDR3
-				cm.Parameters.AddWithValue("@p6", .GetData(iRow, 6))			' SHIP_CITY
-				cm.Parameters.AddWithValue("@p7", .GetData(iRow, 7))			' SHIP_STATE
-				cm.Parameters.AddWithValue("@p8", .GetData(iRow, 8))			' SHIP_ZIP
-				cm.Parameters.AddWithValue("@p9", .GetData(iRow, 9))			' SHIP_ZIP_EXT
-				cm.Parameters.AddWithValue("@p10", Now)							' SHIP_TRANSDATE
-				cm.Parameters.AddWithValue("@p11", Now)							' SHIP_DATETIME
+				If .Rows.Count > 1 Then
+					strSql = "INSERT INTO shipping VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11)"
+					cn = New SqlConnection(ConnectionString)
+					cm = New SqlCommand(strSql, cn)
+					' SHIPPING is seeded from the same school row: its name and address come from grid
+					' columns 2 to 9, and it is marked with SHIP_DEFAULT = 1.
+					cm.Parameters.AddWithValue("@p1", .GetData(iRow, 2))			' SHIP_NAME
+					cm.Parameters.AddWithValue("@p2", 1)							' SHIP_DEFAULT
+					cm.Parameters.AddWithValue("@p3", .GetData(iRow, 3))			' SHIP_ADDR1
+					cm.Parameters.AddWithValue("@p4", .GetData(iRow, 4))			' SHIP_ADDR2
+					cm.Parameters.AddWithValue("@p5", .GetData(iRow, 5))			' SHIP_ADDR3
+					cm.Parameters.AddWithValue("@p6", .GetData(iRow, 6))			' SHIP_CITY
+					cm.Parameters.AddWithValue("@p7", .GetData(iRow, 7))			' SHIP_STATE
+					cm.Parameters.AddWithValue("@p8", .GetData(iRow, 8))			' SHIP_ZIP
+					cm.Parameters.AddWithValue("@p9", .GetData(iRow, 9))			' SHIP_ZIP_EXT
+					cm.Parameters.AddWithValue("@p10", Now)							' SHIP_TRANSDATE
+					cm.Parameters.AddWithValue("@p11", Now)							' SHIP_DATETIME
 
-				cn.Open()
-				iRetVal = cm.ExecuteNonQuery
+					cn.Open()
+					iRetVal = cm.ExecuteNonQuery
+				End If
 
 			End With
 

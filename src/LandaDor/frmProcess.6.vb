@@ -46,6 +46,7 @@ Partial Public Class frmProcess
                 ' rows, and existing rows get ''. Both columns are added in one statement, so
                 ' checking for SHIP_ATTN alone stands for both.
                 SQL = "ALTER TABLE purc_info ADD SHIP_ATTN varchar(50) not null default '', SHIP_VENDOR_ATTN varchar(50) not null default ''"
+                cn.Close()
                 cn = New SqlClient.SqlConnection(ConnectionString)
                 Dim sqlCmnd0 As New SqlClient.SqlCommand(SQL, cn)
                 cn.Open()
@@ -98,6 +99,7 @@ Partial Public Class frmProcess
             If exists = 0 Then
                 ' Existing vendors get 'N' through the default.
                 SQL = "ALTER TABLE vend_info ADD vend_1098T_sw char(1) not null default 'N'"
+                cn.Close()
                 cn = New SqlClient.SqlConnection(ConnectionString)
                 Dim sqlCmnd0 As New SqlClient.SqlCommand(SQL, cn)
                 cn.Open()
@@ -498,9 +500,6 @@ Partial Public Class frmProcess
                 ' The po_fisyr filter above makes this the same value as FiscalYear.
                 fisyr = Original_row.Item(1)
                 OrderNo = Original_row.Item(2)
-                If OrderNo = "00008055" Then
-                    Stop
-                End If
                 ' CHECK FOR DETAIL
                 SQL = "SELECT podt_autoinc_key, podt_status, podt_qty, podt_unitp, podt_amount, af_acct_num, af_acct_name, as_acct_num, as_acct_name, ocex_code, podt_descr, podt_transdate, podt_datetime " _
                     & "FROM purc_info AS h, purc_detl AS d " _
@@ -509,7 +508,8 @@ Partial Public Class frmProcess
                     & "AND h.po_num = d.po_num " _
                     & "AND h.bank_acct_num = @p1 " _
                     & "AND h.po_fisyr = @p2 " _
-                    & "AND h.po_num = @p3"
+                    & "AND h.po_num = @p3 " _
+                    & "ORDER BY d.podt_autoinc_key"
                 cn = New SqlClient.SqlConnection(ConnectionString)
                 Detail_cmd = New SqlClient.SqlCommand(SQL, cn)
                 With Detail_cmd
@@ -604,8 +604,8 @@ Partial Public Class frmProcess
                                     Original_cmd.Dispose()
                                 End Try
                             End If
-                            ' Skip passes over exactly one following row of Detail_dt. That row is
-                            ' the matched partner only when rows arrive in key order, and skipping
+                            ' Skip passes over exactly one following row of Detail_dt. The rows
+                            ' arrive in key order, so that row is the matched partner, and skipping
                             ' it keeps the partner from being tested against key + 2.
                             If ctr3 > 0 Then
                                 Skip = True
@@ -703,7 +703,7 @@ Partial Public Class frmProcess
             Using cn As New SqlConnection(ConnectionString)
                 cn.Open()
                 ' Check if table exists
-                SSQL = "SELECT COUNT(*) FROM INFORMATION_SCHEMA.COLUMNS WHERE COLUMN_NAME LIKE 'Reports'"
+                SSQL = "SELECT COUNT(*) FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME LIKE 'Reports'"
                 Using mycmd2 As New SqlCommand(SSQL, cn)
                     result = CInt(mycmd2.ExecuteScalar())
                 End Using

@@ -408,6 +408,7 @@ Partial Public Class frmProcess
                             cn.Open()
                         End If
                         cmd.ExecuteNonQuery()
+                        cn.Close()
 
                         Application.DoEvents()
                     Next

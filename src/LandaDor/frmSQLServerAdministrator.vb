@@ -74,8 +74,8 @@ Public Class frmSQLServerAdministrator
             sqlstring = txtSSQL.Text.Trim
         End If
         Try
-            ' If the constructor throws, the empty outer Catch hides it, and the grid keeps its
-            ' previous contents.
+            ' If the constructor throws, the outer Catch tells it and cuts the grid back to its
+            ' header row.
             queryanalyzer = New QueryAnalyzer(Authorization)
             Try
                 Cursor = Cursors.WaitCursor
@@ -96,6 +96,8 @@ Public Class frmSQLServerAdministrator
                 Cursor = Cursors.Default
             End Try
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, _msgtitle)
+            SSQLGrid.Rows.Count = 1
         End Try
 
         ' Display row count in the status bar
@@ -142,6 +144,8 @@ Public Class frmSQLServerAdministrator
                 Cursor = Cursors.Default
             End Try
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, _msgtitle)
+            SSQLGrid.Rows.Count = 1
         End Try
 
         ' Display row count in the status bar
@@ -179,11 +183,11 @@ Public Class frmSQLServerAdministrator
             Com1Open.CheckFileExists = True
             Com1Open.CheckPathExists = True
             Com1Open.ShowReadOnly = False
-            Com1Open.ShowDialog()
+            ' A cancelled dialog imports nothing, whatever file was chosen before.
+            If Com1Open.ShowDialog() <> DialogResult.OK Then Exit Sub
             FilePath = Com1Open.FileName
 
-            ' Cancelling the dialog leaves the designer's preset FileName, which is the marker for
-            ' doing nothing.
+            ' The designer's preset FileName is the marker for doing nothing.
             If FilePath = "Please select a file" Then
                 ' do nothing
             Else
@@ -213,7 +217,8 @@ Public Class frmSQLServerAdministrator
             End If
 
         Catch ex As Exception
-            Console.WriteLine(ex.Message)
+            lblProgressVendors.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, _msgtitle)
         End Try
 
     End Sub
@@ -276,9 +281,8 @@ Public Class frmSQLServerAdministrator
 
             Return myVendors
         Catch ex As Exception
-            ' Returning Nothing makes the caller's For Each throw, which ends in the outer Catch,
-            ' so nothing is imported.
-            Return Nothing
+            ' The error goes to the caller's Catch, which tells it, so nothing is imported.
+            Throw
 
         End Try
 
@@ -305,8 +309,8 @@ Public Class frmSQLServerAdministrator
         Try
 
             ' vend_number is computed inside the INSERT as MAX+1, left-padded to five digits, so a
-            ' highest value of 42 gives "00043". On an empty table MAX is NULL, so the number is
-            ' NULL.
+            ' highest value of 42 gives "00043". On an empty table MAX is NULL, taken as 0, so the
+            ' first vendor is "00001".
             vendorSQL = "INSERT INTO vend_info (vend_number, vend_name, vend_status, vend_1099_sw, vend_addr1, vend_addr2, vend_addr3, " &
             "vend_city, vend_state, vend_zip, vend_zip_ext, " &
             "vend_phone1, vend_phone1_ext, vend_phone2, vend_phone2_ext, " &
@@ -314,7 +318,7 @@ Public Class frmSQLServerAdministrator
             "vend_ssn, vend_1098t_sw, " &
             "vend_remit_name, vend_remit_addr1, vend_remit_addr2, vend_remit_addr3, vend_remit_city, vend_remit_state, vend_remit_zip, vend_remit_zip_ext, " &
             "vend_w9_sw, vend_ein_sw, vend_1099_name) " &
-            "VALUES ((SELECT (RIGHT('00000'+CAST((SELECT MAX(vend_number) + 1 FROM Vend_Info) AS VARCHAR(5)),5))), " &
+            "VALUES ((SELECT (RIGHT('00000'+CAST((SELECT ISNULL(MAX(vend_number), 0) + 1 FROM Vend_Info) AS VARCHAR(5)),5))), " &
             "@p2, " &
             "@p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17, @p18, @p19, @p20, @p21, @p22, @p23, @p24, @p25, @p26, @p27, @p28, @p29, @p30)"
 
