@@ -80,16 +80,17 @@ Public Class BackupTests
     Public Sub UpdateScriptsOfThisSiteAreRunAndOtherSitesScriptsLeft()
         LandaDor.Main.Authorization = Auth
         Dim script = Function(site As String) Path.Combine(Application.StartupPath, $"Query_Prod-1_Inst-{CInt(Auth.SchoolNumber)}_Site-{site}_1.txt")
-        File.WriteAllText(script(CInt(Auth.SiteNumber)), "UPDATE BANK_INFO SET BANK_NAME = 'This site'")
-        File.WriteAllText(script(CInt(Auth.SiteNumber) & "2"), "UPDATE BANK_INFO SET BANK_NAME = 'Other site'")
+        Dim thisSite As String = script(CInt(Auth.SiteNumber)), otherSite As String = script(CInt(Auth.SiteNumber) & "2")
+        File.WriteAllText(thisSite, "UPDATE BANK_INFO SET BANK_NAME = 'This site'")
+        File.WriteAllText(otherSite, "UPDATE BANK_INFO SET BANK_NAME = 'Other site'")
         Try
             Dim update As New UpdateClass(UpdateClass.UpdateStep.CheckForScripts)
             update.StartStep()
-            Assert.False(File.Exists(script(CInt(Auth.SiteNumber))))
-            Assert.True(File.Exists(script(CInt(Auth.SiteNumber) & "2")))
+            Assert.False(File.Exists(thisSite))
+            Assert.True(File.Exists(otherSite))
             Assert.Equal("This site", Scalar("SELECT BANK_NAME FROM BANK_INFO"))
         Finally
-            File.Delete(script(CInt(Auth.SiteNumber) & "2"))
+            File.Delete(otherSite)
         End Try
     End Sub
 
