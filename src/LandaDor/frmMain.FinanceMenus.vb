@@ -5,7 +5,6 @@ Imports AF_Master.modConstants
 
 Namespace LandaDor
 Partial Friend Class frmMain
-    Inherits System.Windows.Forms.Form
 
 #Region "Variables"
 

@@ -5,7 +5,6 @@ Imports System.IO
 
 Namespace LandaDor
 Partial Friend Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Enum PERMISSIONS As Integer
         PACCOUNTS = 110

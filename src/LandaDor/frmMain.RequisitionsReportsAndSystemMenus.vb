@@ -28,7 +28,6 @@ Imports AF_Users
 
 Namespace LandaDor
 Partial Friend Class frmMain
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Every module handler follows the same pattern. The outer Catch reports constructor failures,

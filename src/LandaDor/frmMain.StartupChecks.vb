@@ -23,7 +23,6 @@ Imports AF_Users.Users
 
 Namespace LandaDor
 Partial Class frmMain
-    Inherits System.Windows.Forms.Form
 
     'declarations
 

@@ -10,7 +10,6 @@ Imports LandaDor.Main
 
 Namespace LandaDor
 Partial Friend Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private components As System.ComponentModel.IContainer
 

@@ -2,7 +2,6 @@ Imports System.Data.SqlClient
 
 Namespace LandaDor
 Partial Public Class frmProcess
-	Inherits System.Windows.Forms.Form
 
 	Private Sub DoAlterCheckAuditTable_04102012(ByVal eversionnumber As String)
 

@@ -13,7 +13,6 @@ Imports AF_Master.modGlobals
 
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
 #Region " Declarations - Read/Write "
 

@@ -5,7 +5,6 @@ Imports C1.C1Zip
 
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Adds SCHI_DIST_LETTER when absent, then sets it from SCHI_DISTRICT_ID. The add is skipped

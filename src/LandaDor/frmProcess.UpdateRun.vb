@@ -6,7 +6,6 @@ Imports System.Threading
 
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
     Public Sub DoUpdate()
         Dim slastversion As String = ""

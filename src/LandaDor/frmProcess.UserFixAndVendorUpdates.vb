@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
 #Region "update 2008 migration repairs"
     ''' <summary>

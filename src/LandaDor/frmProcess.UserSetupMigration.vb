@@ -2,7 +2,6 @@ Imports System.Data.SqlClient
 
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Moves the old per-column user rights into the new per-module tables. It reads the rights of

@@ -5,7 +5,6 @@ Imports System.Data.OleDb
 
 Namespace LandaDor
 Partial Public Class frmProcess
-    Inherits System.Windows.Forms.Form
 
     Private _Catalog As String
 
