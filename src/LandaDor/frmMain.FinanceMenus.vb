@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Imports AF_Receipts
 Imports C1.Win.C1FlexGrid
-Imports AF_Master.modConstants
 
 Namespace LandaDor
 Partial Friend Class frmMain

@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.Threading
 Imports System.Data.SqlClient
 Imports C1.Win.C1FlexGrid
-Imports AF_Accounts.clsAF_Accounts
 Imports AF_Accounts
 Imports AF_Banks
 Imports AF_Checks
@@ -22,8 +21,6 @@ Imports AF_Adjustments
 Imports AF_Vendors
 Imports AF_Voids
 Imports AF_Master
-Imports AF_Master.modGlobals
-Imports AF_Master.modFunctions
 Imports AF_Users
 
 Namespace LandaDor

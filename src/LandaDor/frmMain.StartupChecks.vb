@@ -1,25 +1,7 @@
-Imports AF_Adjustments.Adjustments
-Imports AF_Banks.Banks
-Imports AF_Checks.Checks
-Imports AF_Deposits.Deposits
-Imports AF_Master.Activity
-Imports AF_Master.Main
-Imports AF_OCAS_Exp.CBI_Backup
-Imports AF_OCAS_Rev.CBI_Backup
-Imports AF_PurchaseOrders2.PO2_
-Imports AF_Reconciliation.Reconcile
-Imports AF_Reporting.Reports
-Imports AF_School.School
-Imports AF_System.System
-Imports AF_Vendors.Vendors
 Imports C1.Win.C1FlexGrid
 Imports System.Data.SqlClient
 Imports System.IO
 Imports AF_Receipts.Receipts
-Imports AF_Invoices.Invoices
-Imports AF_Requisitions.Requisitions
-Imports AF_Accounts.Accounts
-Imports AF_Users.Users
 
 Namespace LandaDor
 Partial Class frmMain

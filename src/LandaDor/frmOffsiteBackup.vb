@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Threading
-Imports AF_Reporting.Application
 
 Namespace LandaDor
 Public Class frmOffsiteBackup

@@ -7,7 +7,6 @@ Imports System.Data.SqlClient
 Imports System.Drawing
 Imports System.Windows.Forms
 
-Imports AF_Master.modGlobals
 
 #End Region
 
