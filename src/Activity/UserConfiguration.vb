@@ -41,9 +41,8 @@ Public Class UserConfiguration
             Me.ConnectionString = authorization.ConnectionString
             Me._UserKey = userkey
             Me._Assembly = assembly
-            ' Parsing the member's own name gives back its number, so CHECKS yields 310, the value
-            ' stored in assm_id.
-            Me._AssemblyID = CInt(System.Enum.Parse(GetType(AFAssembly), assembly.ToString()))
+            ' The member's number is the value stored in assm_id, so CHECKS gives 310.
+            Me._AssemblyID = CInt(assembly)
             ' Goes through the Section setter, so CHECKS becomes "[CHECKS]".
             Me.Section = assembly.ToString
 
