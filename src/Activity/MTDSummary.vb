@@ -340,13 +340,13 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameters
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
                     ' The fiscal year is bound as passed, not the calendar year used for the
                     ' dates. July to December rows are therefore matched on fiscalYear even though
                     ' their dates fall in the previous calendar year.
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' set variable value
                     _AdjustExpenseBalance = CType(command.ExecuteScalar, Decimal)
@@ -365,10 +365,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameters
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
 
                     _AdjustRevenueBalance = CType(command.ExecuteScalar, Decimal)
@@ -387,10 +387,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameters
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' create reader
                     Using reader As SqlDataReader = command.ExecuteReader
@@ -446,7 +446,7 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
 
                     ' create reader
                     Using reader As SqlDataReader = command.ExecuteReader
@@ -474,7 +474,7 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
 
                     ' create reader
                     Using reader As SqlDataReader = command.ExecuteReader
@@ -522,10 +522,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _EncumbranceBalance = CType(command.ExecuteScalar(), Decimal)
@@ -563,10 +563,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _ChecksIssuedBalance = CType(command.ExecuteScalar(), Decimal)
@@ -587,10 +587,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _ChecksFinalBalance = CType(command.ExecuteScalar(), Decimal)
@@ -629,11 +629,11 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
                     ' The current-year total uses = and the prior total uses <, so the two sums
                     ' never overlap. Prior covers every earlier fiscal year, not just the one
                     ' before.
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
 
                     ' execute command
                     _ChecksOutstanding = CType(command.ExecuteScalar(), Decimal)
@@ -653,8 +653,8 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
 
                     ' execute command
                     _ChecksOutstandingPrior = CType(command.ExecuteScalar(), Decimal)
@@ -690,10 +690,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _ReceiptsIssuedBalance = CType(command.ExecuteScalar(), Decimal)
@@ -713,10 +713,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _ReceiptsFinalBalance = CType(command.ExecuteScalar(), Decimal)
@@ -753,10 +753,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _VoidChecksBalance = CType(command.ExecuteScalar(), Decimal)
@@ -793,10 +793,10 @@ Public Class MTDSummary
                 Using command As New SqlCommand(SSQL, connection)
 
                     ' add parameter
-                    command.Parameters.AddWithValue("@p1", CObj(BankaccountNumber))
-                    command.Parameters.AddWithValue("@p2", CObj(FiscalYear))
-                    command.Parameters.AddWithValue("@p3", CObj(BeginningDate))
-                    command.Parameters.AddWithValue("@p4", CObj(EndingDate))
+                    command.Parameters.AddWithValue("@p1", BankaccountNumber)
+                    command.Parameters.AddWithValue("@p2", FiscalYear)
+                    command.Parameters.AddWithValue("@p3", BeginningDate)
+                    command.Parameters.AddWithValue("@p4", EndingDate)
 
                     ' execute command
                     _VoidReceiptsBalance = CType(command.ExecuteScalar(), Decimal)
