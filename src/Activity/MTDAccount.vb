@@ -105,19 +105,19 @@ Public Class MTDAccount
             Me.Historical = False
         End If
        
-        Dim _year As Integer
+        Dim year As Integer
 
         ' Periods are calendar month numbers. Months 1 to 6 fall in the calendar year named by
         ' fiscalYear, and months 7 to 12 fall in the year before. For fiscal year N, period 9
         ' covers month 9 of year N-1 and period 3 covers month 3 of year N. A period outside 1 to
         ' 12 makes the Date constructor throw.
         If period <= 6 Then
-            _year = fiscalYear
+            year = fiscalYear
         Else
-            _year = fiscalYear - 1
+            year = fiscalYear - 1
         End If
 
-        Dim start As Date = New Date(_year, period, 1)
+        Dim start As Date = New Date(year, period, 1)
         Dim finish As Date = start.AddMonths(1)
         _BeginningDate = start
         ' The end is one second before the first of the next month, so the inclusive BETWEEN in
@@ -188,15 +188,15 @@ Public Class MTDAccount
             End Using
         End Using
 
-        Dim _year As Integer
+        Dim year As Integer
 
         If period <= 6 Then
-            _year = fiscalYear
+            year = fiscalYear
         Else
-            _year = fiscalYear - 1
+            year = fiscalYear - 1
         End If
 
-        Dim start As Date = New Date(_year, period, 1)
+        Dim start As Date = New Date(year, period, 1)
         Dim finish As Date = start.AddMonths(1)
         _BeginningDate = start
         _EndingDate = finish.AddSeconds(-1)
