@@ -169,7 +169,7 @@ Public Class MTDSummary
         End Get
     End Property
 
-    ' BANK CURRENT BANK
+    ' BANK CURRENT BALANCE
     Public ReadOnly Property BankCurrentBalance() As Decimal
         Get
             Return _BankCurrentBalance

@@ -1,14 +1,12 @@
 Imports System.Data.SqlClient
 Namespace Activity
 ''' <summary>
-''' Account Total for a given year
+''' Account Total for a given year.
+''' Loads every total for one bank account, fund account and subaccount once, in the constructor.
+''' The properties only read the stored values or combine them, so later database changes are not
+''' seen until a new instance is built.
 ''' </summary>
 Public Class YTDAccount
-   ''' <summary>
-   ''' Loads every total for one bank account, fund account and subaccount once, in the constructor.
-   ''' The properties only read the stored values or combine them, so later database changes are not
-   ''' seen until a new instance is built.
-   ''' </summary>
    Private p_AccountNumber As String
    Private p_SubaccountNumber As String
    Private ReadOnly BankaccountNumber As String
