@@ -10,7 +10,7 @@ Partial Public Class frmProcess
     Public Sub DoUpdate()
         Dim slastversion As String = ""
         Dim doworking As Double
-        Dim dovalue As Boolean = True
+        Dim bcontinue As Boolean = True
 
         Try
             Using cn As New SqlConnection(ConnectionString)
@@ -40,7 +40,7 @@ Partial Public Class frmProcess
         Try
             ' An empty Case only moves on to the next version. The loop stops at the first version
             ' with no Case, apart from 1.50 and 1.51, which are stepped over.
-            Do While dovalue
+            Do While bcontinue
                 Select Case slastversion
                     Case "1.03"
                     Case "1.04"
@@ -140,9 +140,9 @@ Partial Public Class frmProcess
                     Case "1.71"
                         DoAlteReceiptTableAddNotesColumn(slastversion)
                     Case Else
-                        dovalue = False
-                        If slastversion = "1.50" Then dovalue = True
-                        If slastversion = "1.51" Then dovalue = True
+                        bcontinue = False
+                        If slastversion = "1.50" Then bcontinue = True
+                        If slastversion = "1.51" Then bcontinue = True
                 End Select
 
                 ' The version is parsed again from its two-decimal text on every pass, so adding
@@ -185,11 +185,11 @@ Partial Public Class frmProcess
     ''' </summary>
     Private Function GetUpdate(ByVal eversion As String) As Integer
         Dim cm As SqlCommand
-        Dim sget As String
+        Dim squery As String
 
         Try
-            sget = "SELECT sysu_completed FROM System_Updates WHERE sysu_version = @p1"
-            cm = New SqlCommand(sget, cn)
+            squery = "SELECT sysu_completed FROM System_Updates WHERE sysu_version = @p1"
+            cm = New SqlCommand(squery, cn)
 
             cm.Parameters.AddWithValue("@p1", eversion)
             ' If no row matches, ExecuteScalar returns Nothing, which converts to 0.
@@ -205,7 +205,7 @@ Partial Public Class frmProcess
 
     Private Sub SetStartProcess()
         'sets the date of the database change
-        Dim edata As Integer
+        Dim iexistingkey As Integer
         Dim squery As String
         Dim cm As SqlCommand
         Try
@@ -215,8 +215,8 @@ Partial Public Class frmProcess
             cm.Parameters.AddWithValue("@p1", Me.VersionNumber)
             cn.Open()
             ' A missing row gives Nothing, which becomes 0. A failure here is only logged, leaving
-            ' edata at 0, so the insert below is still tried.
-            edata = cm.ExecuteScalar()
+            ' iexistingkey at 0, so the insert below is still tried.
+            iexistingkey = cm.ExecuteScalar()
             cn.Close()
         Catch ex As Exception
             WriteLogEntry(My.Resources.FrmProcessError, MCONTROL, "SetStartProcess(A)", ex.Message)
@@ -227,7 +227,7 @@ Partial Public Class frmProcess
         Try
             ' A row that already exists for this version, such as one from an unfinished earlier
             ' run, is reused and not inserted again.
-            If edata = 0 Then
+            If iexistingkey = 0 Then
                 squery = "INSERT System_Updates (sysu_version, sysu_begin_date, sysu_process_name) VALUES (@p1, @p2, @p3)"
                 cn = New SqlConnection(Me.ConnectionString)
                 cm = New SqlCommand(squery, cn)
@@ -290,13 +290,11 @@ Partial Public Class frmProcess
     Private Sub Uncompress(ByVal edirectory As String, ByVal efilename As String)
         'Method used to uncompress the zip file
         Dim zip As C1ZipFile
-        Dim filepath As String
         Dim index As Integer
         Try
             zip = New C1ZipFile
             ' The two parts are joined as they are, so edirectory must end with a path separator.
-            filepath = edirectory & efilename
-            zip.Open(filepath)
+            zip.Open(edirectory & efilename)
             For Each e As C1ZipEntry In zip.Entries
                 ' Entries are extracted by position, and index follows the loop order. Errors are
                 ' logged and not rethrown.
