@@ -162,7 +162,7 @@ Partial Public Class frmProcess
     ''' Adds notes columns to receipt_info, purc_info and chks_info over one connection. Each check
     ''' stands alone, so a rerun after a partial failure adds only what is still missing.
     ''' </summary>
-    Private Function DoAlteReceiptTableAddNotesColumn(ByVal eVersionNumber As String) As Boolean
+    Private Function DoAlterReceiptTableAddNotesColumn(ByVal eVersionNumber As String) As Boolean
         ' Modify the string below to contain what the process name will be (i.e. Modify Accounts Table)
         lblMsg1.Text = "Performing update"
         lblMsg2.Text = "Please wait..."

@@ -132,13 +132,13 @@ Partial Public Class frmProcess
                     Case "1.67"
                         DoAlterReceiptTable(slastversion)
                     Case "1.68"
-                        DoAlteReceiptTableAddNotesColumn(slastversion)
+                        DoAlterReceiptTableAddNotesColumn(slastversion)
                     Case "1.69"
-                        DoAlteReceiptTableAddNotesColumn(slastversion)
+                        DoAlterReceiptTableAddNotesColumn(slastversion)
                     Case "1.70"
-                        DoAlteReceiptTableAddNotesColumn(slastversion)
+                        DoAlterReceiptTableAddNotesColumn(slastversion)
                     Case "1.71"
-                        DoAlteReceiptTableAddNotesColumn(slastversion)
+                        DoAlterReceiptTableAddNotesColumn(slastversion)
                     Case Else
                         bcontinue = False
                         If slastversion = "1.50" Then bcontinue = True
