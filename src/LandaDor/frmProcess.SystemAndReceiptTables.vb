@@ -518,9 +518,7 @@ Partial Public Class frmProcess
         SetStartProcess()
 
         Try
-            ' COL_NAME holds the full ALTER statement text, not a column name. It is assigned
-            ' afresh before each use.
-            Dim COL_NAME As String
+            Dim strSql As String
             Using cn As New SqlConnection(ConnectionString)
                 Using sqlqury As New SqlCommand("SELECT COUNT(*) FROM INFORMATION_SCHEMA.COLUMNS WHERE COLUMN_NAME LIKE @p1", cn)
                     sqlqury.Parameters.AddWithValue("@p1", "AF_MTD_VOIDCHK")
@@ -532,8 +530,8 @@ Partial Public Class frmProcess
                     If count = 0 Then
                         ' Decimal(13,2) keeps 11 digits before the point and 2 after, so the
                         ' largest total is 99,999,999,999.99. Existing rows start at 0.00.
-                        COL_NAME = "ALTER TABLE ACCT_INFO ADD AF_MTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        strSql = "ALTER TABLE ACCT_INFO ADD AF_MTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -546,8 +544,8 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_INFO ADD AF_MTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        strSql = "ALTER TABLE ACCT_INFO ADD AF_MTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -560,8 +558,8 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_INFO ADD AF_YTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        strSql = "ALTER TABLE ACCT_INFO ADD AF_YTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -574,8 +572,8 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_INFO ADD AF_YTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        strSql = "ALTER TABLE ACCT_INFO ADD AF_YTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -590,9 +588,9 @@ Partial Public Class frmProcess
                     If count = 0 Then
                         ' The trailing spaces in the first string separate the table name from ADD
                         ' when the two parts are joined.
-                        COL_NAME = "ALTER TABLE ACCT_SUB  " & _
+                        strSql = "ALTER TABLE ACCT_SUB  " & _
                                     "ADD AS_MTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -605,9 +603,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_SUB  " & _
+                        strSql = "ALTER TABLE ACCT_SUB  " & _
                                     "ADD AS_MTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -620,9 +618,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_SUB  " & _
+                        strSql = "ALTER TABLE ACCT_SUB  " & _
                                     "ADD AS_YTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -635,9 +633,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_SUB  " & _
+                        strSql = "ALTER TABLE ACCT_SUB  " & _
                                     "ADD AS_YTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -652,9 +650,9 @@ Partial Public Class frmProcess
                     If count = 0 Then
                         ' As with ACCT_SUB, the trailing spaces keep ACCT_HISTORY and ADD apart
                         ' once the strings are concatenated.
-                        COL_NAME = "ALTER TABLE ACCT_HISTORY   " & _
+                        strSql = "ALTER TABLE ACCT_HISTORY   " & _
                                     "ADD AHST_MTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -667,9 +665,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_HISTORY   " & _
+                        strSql = "ALTER TABLE ACCT_HISTORY   " & _
                                     "ADD AHST_MTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -682,9 +680,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_HISTORY   " & _
+                        strSql = "ALTER TABLE ACCT_HISTORY   " & _
                                     "ADD AHST_YTD_VOIDCHK Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
@@ -697,9 +695,9 @@ Partial Public Class frmProcess
 
                     Dim count As Integer = sqlqury.ExecuteScalar
                     If count = 0 Then
-                        COL_NAME = "ALTER TABLE ACCT_HISTORY   " & _
+                        strSql = "ALTER TABLE ACCT_HISTORY   " & _
                                     "ADD AHST_YTD_VOIDRCPT Decimal (13,2) NOT NULL Default 0.0"
-                        Using sqlupdtqury As New SqlCommand(COL_NAME, cn)
+                        Using sqlupdtqury As New SqlCommand(strSql, cn)
                             sqlupdtqury.ExecuteNonQuery()
                         End Using
                     End If
