@@ -27,7 +27,7 @@ Partial Public Class frmProcess
         VersionNumber = eVersionNumber
         SetStartProcess()
         Dim sSql As String
-        Dim sID As String
+        Dim sDistLetter As String
         Try
             Using cn As New SqlConnection(ConnectionString)
                 ' The check matches the column name in any table or view of the database, so a
@@ -52,10 +52,10 @@ Partial Public Class frmProcess
                     If cn.State <> ConnectionState.Open Then
                         cn.Open()
                     End If
-                    sID = CStr(Command.ExecuteScalar)
+                    sDistLetter = CStr(Command.ExecuteScalar)
                     sSql = "UPDATE SCHOOL_INFO SET SCHI_DIST_LETTER = @ID"
                     Using aCommand As New SqlCommand(sSql, cn)
-                        aCommand.Parameters.AddWithValue("@ID", sID)
+                        aCommand.Parameters.AddWithValue("@ID", sDistLetter)
                         aCommand.ExecuteNonQuery()
                     End Using
                 End Using
@@ -158,8 +158,8 @@ Partial Public Class frmProcess
         VersionNumber = eVersionNumber
         SetStartProcess()
         Try
-            Dim sName As String = ""            'LOGICAL NAME OF .LDF FILE
-            Dim sLogName As String = ""         'LOGICAL NAME OF ANY FILE
+            Dim sLogName As String = ""         'LOGICAL NAME OF .LDF FILE
+            Dim sFileName As String = ""        'LOGICAL NAME OF ANY FILE
             Using cn As New SqlConnection(ConnectionString)
                 If cn.State <> ConnectionState.Open Then
                     cn.Open()
@@ -169,17 +169,17 @@ Partial Public Class frmProcess
                 Using Command As New SqlCommand("SELECT name, type FROM sys.master_files WHERE database_id = db_id()", cn)
                     Using dr As SqlDataReader = Command.ExecuteReader
                         While dr.Read
-                            sLogName = CStr(dr(0))
+                            sFileName = CStr(dr(0))
                             If CInt(dr(1)) = 1 Then
                                 'LOG FILE DETAIL
-                                sName = sLogName
+                                sLogName = sFileName
                             End If
                         End While
                     End Using
                     ' ALTER DATABASE takes no parameters for names, so the database name is
                     ' bracket-quoted with ] doubled and the file name string-quoted with '
                     ' doubled. For example, a]b becomes [a]]b] and O'Neil becomes N'O''Neil'.
-                    SSQL = String.Format("ALTER DATABASE [{0}] MODIFY FILE ( NAME = N'{1}', MAXSIZE = UNLIMITED)", If(Catalog, "").Replace("]", "]]"), If(sName, "").Replace("'", "''"))
+                    SSQL = String.Format("ALTER DATABASE [{0}] MODIFY FILE ( NAME = N'{1}', MAXSIZE = UNLIMITED)", If(Catalog, "").Replace("]", "]]"), If(sLogName, "").Replace("'", "''"))
                     Using Cmd As New SqlCommand(SSQL, cn)
                         Cmd.ExecuteNonQuery()
                     End Using
@@ -187,7 +187,7 @@ Partial Public Class frmProcess
             End Using
 
         Catch ex As Exception
-            ' This is the only routine here that writes a log entry before rethrowing.
+            ' This is the only routine in this file that writes a log entry before rethrowing.
             WriteLogEntry(My.Resources.FrmProcessError, MCONTROL, "DoAlterLogFileGrowth_02112021()", ex.Message)
             Throw
         End Try
@@ -271,8 +271,8 @@ Partial Public Class frmProcess
         Dim cmd As SqlCommand
         Dim dt As DataTable
         Dim da As SqlDataAdapter
-        Dim iYear, lRow As Integer
-        Dim sKey As String
+        Dim iPODTKey, lRow As Integer
+        Dim sStatus As String
         Dim dAmount As Decimal
 
         Try
@@ -297,18 +297,18 @@ Partial Public Class frmProcess
             With Me.GridWrk
                 cn = New SqlConnection(ConnectionString)
                 For lRow = 1 To .Rows.Count - 1
-                    iYear = CInt(.GetData(lRow, 1))
-                    sKey = CStr(.GetData(lRow, 2)).ToUpper
+                    iPODTKey = CInt(.GetData(lRow, 1))
+                    sStatus = CStr(.GetData(lRow, 2)).ToUpper
                     dAmount = CDec(.GetData(lRow, 3))
                     ' Only invoice statuses C, P and O add to invoice_total. For example, groups
                     ' of 100.00 with status C and 40.00 with status V raise the line by 100.00
                     ' only.
-                    If sKey = "C" Or sKey = "P" Or sKey = "O" Then
+                    If sStatus = "C" Or sStatus = "P" Or sStatus = "O" Then
                         sSql = "UPDATE purc_detl SET invoice_total = invoice_total + @p1 "
                         sSql += "WHERE podt_autoinc_key = @p2"
                         cmd = New SqlCommand(sSql, cn)
                         cmd.Parameters.AddWithValue("@p1", dAmount)
-                        cmd.Parameters.AddWithValue("@p2", iYear)
+                        cmd.Parameters.AddWithValue("@p2", iPODTKey)
                         If cn.State <> ConnectionState.Open Then
                             cn.Open()
                         End If
@@ -353,17 +353,17 @@ Partial Public Class frmProcess
 
             With Me.GridWrk
                 For lRow = 1 To .Rows.Count - 1
-                    iYear = CInt(.GetData(lRow, 1))
-                    sKey = CStr(.GetData(lRow, 2)).ToUpper
+                    iPODTKey = CInt(.GetData(lRow, 1))
+                    sStatus = CStr(.GetData(lRow, 2)).ToUpper
                     dAmount = CDec(.GetData(lRow, 3))
                     ' For checks, statuses C, F and O add to expense_total; every other status is
                     ' skipped.
-                    If sKey = "C" Or sKey = "F" Or sKey = "O" Then
+                    If sStatus = "C" Or sStatus = "F" Or sStatus = "O" Then
                         sSql = "UPDATE purc_detl SET expense_total = expense_total + @p1 "
                         sSql += "WHERE podt_autoinc_key = @p2"
                         cmd = New SqlCommand(sSql, cn)
                         cmd.Parameters.AddWithValue("@p1", dAmount)
-                        cmd.Parameters.AddWithValue("@p2", iYear)
+                        cmd.Parameters.AddWithValue("@p2", iPODTKey)
                         If cn.State <> ConnectionState.Open Then
                             cn.Open()
                         End If
