@@ -148,10 +148,10 @@ Partial Friend Class frmMain
 
             ' Timer1 is switched off here whatever the designer set, while Timer2 and Timer3 are
             ' switched on. None of this happens if an earlier step threw.
-            Timer1.Enabled = False 'XML Download
-            Timer2.Enabled = True ' Form fade in in Form Load
-            Timer3.Enabled = True ' Timer for auto lock
-            ' The form starts at 10% opacity and relies on the Timer2 fade-in to become fully
+            Timer1.Enabled = False ' Form fade
+            Timer2.Enabled = True ' Lockout switch and applied month poll
+            Timer3.Enabled = True ' Requisition poll
+            ' The form starts at 10% opacity and relies on the Timer1 fade-in to become fully
             ' visible. The step size and enabled flag are set together with the opacity, so these
             ' three lines must stay together.
             Me.Opacity = 0.1
