@@ -689,7 +689,7 @@ Partial Friend Class frmMain
     ''' second Mutex element is taken. Later Mutex elements push the count past 2 and are ignored,
     ''' and any other element clears bMutex.
     ''' </summary>
-    Private Sub ReadUnixUpdate()
+    Private Sub ReadLastUpdateDay()
         Dim iDepth As Integer
         Dim bMutex As Boolean
 

@@ -107,8 +107,8 @@ Partial Friend Class frmMain
             'Get requisition approver key
             GetApproverKey()
 
-			'Read the Linux update file to see what code version is installed and if an update is needed.
-			ReadUnixUpdate()
+			'Read the day of the last update from the Interop.64.xml stamp, to see if an update is needed.
+			ReadLastUpdateDay()
 
 			' UserKey must already hold the current user before this call; if no earlier step has
 			' set it, the field default of 0 is passed.
