@@ -587,7 +587,7 @@ Partial Friend Class frmMain
             ' The interval is reset on every tick, so the designer interval only governs the first
             ' tick; after that the poll runs every 10 seconds.
             Timer2.Interval = 10000
-            Dim sdbd As Date
+            Dim dbAppliedDate As Date
 
             Using cn = New SqlClient.SqlConnection(ConnectionString)
                 SSQL = "SELECT cval_curdate FROM Current_Values"
@@ -596,16 +596,16 @@ Partial Friend Class frmMain
                     ' ExecuteScalar gives Nothing when Current_Values has no row, which converts
                     ' to the default date, so the month check below then fails and locks the
                     ' menus.
-                    sdbd = cmd.ExecuteScalar
+                    dbAppliedDate = cmd.ExecuteScalar
                 End Using
             End Using
 
-            Dim slock As Integer
+            Dim lockoutSw As Integer
             Using cn = New SqlClient.SqlConnection(ConnectionString)
                 SSQL = "SELECT Sysi_Lockout_Sw FROM System_info"
                 If cn.State <> ConnectionState.Open Then cn.Open()
                 Using cmd = New SqlClient.SqlCommand(SSQL, cn)
-                    slock = cmd.ExecuteScalar
+                    lockoutSw = cmd.ExecuteScalar
                 End Using
             End Using
 
@@ -613,22 +613,22 @@ Partial Friend Class frmMain
             ' LockoutNotified is cleared only when the switch returns to 0. Value 2 exits and
             ' value 5 disables the menus, but only when UserKey is not -1. Any other value changes
             ' nothing.
-            If slock = 1 And LockoutNotified = False Then
+            If lockoutSw = 1 And LockoutNotified = False Then
                 LockoutNotified = True
                 MsgBox("A system lockdown is about to go into affect for database maintenance, please save your work and exit activity.", MsgBoxStyle.Information)
-            ElseIf slock = 2 And UserKey <> -1 Then
+            ElseIf lockoutSw = 2 And UserKey <> -1 Then
                 Timer2.Enabled = False
                 Timer3.Enabled = False
                 MsgBox("Activity will now exit, an administrator has put a system lockdown into affect for database maintenance.", MsgBoxStyle.Critical)
                 Application.Exit()
-            ElseIf slock = 5 And UserKey <> -1 Then
+            ElseIf lockoutSw = 5 And UserKey <> -1 Then
                 DisableMenu()
                 Licensed = False
                 ' Only Timer2 stops here, so the licence message appears once while requisition
                 ' polling on Timer3 keeps running.
                 Timer2.Enabled = False
                 MsgBox("The license for your institution is not present, please call CYBELIO (555)555-0123 if this is in error." & ControlChars.NewLine & ControlChars.NewLine & "All menu options aside for updating will be disabled.", MsgBoxStyle.OkOnly, "Activity Licensing")
-            ElseIf slock = 0 Then
+            ElseIf lockoutSw = 0 Then
                 LockoutNotified = False
             End If
 
@@ -637,7 +637,7 @@ Partial Friend Class frmMain
             ' Only year and month are compared, so a change of day within the same month is
             ' ignored. On a mismatch both timers stop for good, most menus are disabled and the
             ' File menu is opened, which leaves exit as the practical choice.
-            If AppliedDate.Year <> sdbd.Year Or AppliedDate.Month <> sdbd.Month Then
+            If AppliedDate.Year <> dbAppliedDate.Year Or AppliedDate.Month <> dbAppliedDate.Month Then
                 Timer2.Enabled = False
                 Timer3.Enabled = False
                 Panel1.Visible = True
