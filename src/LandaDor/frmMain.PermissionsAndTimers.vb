@@ -186,10 +186,10 @@ Partial Friend Class frmMain
                 ' DirectCast throws on a NULL rapv_type, and that error is logged and rethrown.
                 ' The type is compared case-insensitively, and values other than A or R grant
                 ' nothing.
-                Dim aim As String = DirectCast(sqlcmd.ExecuteScalar, String)
-                aim = aim.ToUpper
-                If aim = "A" Then UIRequisitionConverter = 1
-                If aim = "R" Then UIRequisitionReviewer = 1
+                Dim approverType As String = DirectCast(sqlcmd.ExecuteScalar, String)
+                approverType = approverType.ToUpper
+                If approverType = "A" Then UIRequisitionConverter = 1
+                If approverType = "R" Then UIRequisitionReviewer = 1
             End If
 
         Catch ex As Exception
@@ -365,11 +365,11 @@ Partial Friend Class frmMain
     ''' </summary>
     Private ReadOnly Property ApplicationDir As String
         Get
-            Dim p_ApplicationDir As String = Application.StartupPath
-            If Not p_ApplicationDir.EndsWith("\") Then
-                p_ApplicationDir += "\"
+            Dim startupDir As String = Application.StartupPath
+            If Not startupDir.EndsWith("\") Then
+                startupDir += "\"
             End If
-            Return p_ApplicationDir
+            Return startupDir
         End Get
     End Property
 
@@ -685,12 +685,12 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' iDepth counts Mutex start tags and never decreases, so only text read directly after the
+    ''' iMutexCount counts Mutex start tags and never decreases, so only text read directly after the
     ''' second Mutex element is taken. Later Mutex elements push the count past 2 and are ignored,
     ''' and any other element clears bMutex.
     ''' </summary>
     Private Sub ReadLastUpdateDay()
-        Dim iDepth As Integer
+        Dim iMutexCount As Integer
         Dim bMutex As Boolean
 
         If File.Exists(XMLInteropFilePath) Then
@@ -701,13 +701,13 @@ Partial Friend Class frmMain
                         Select Case xmlTextReader.NodeType
                             Case XmlNodeType.Element
                                 If xmlTextReader.Name = "Mutex" Then
-                                    iDepth += 1
+                                    iMutexCount += 1
                                     bMutex = True
                                 Else
                                     bMutex = False
                                 End If
                             Case XmlNodeType.Text
-                                If iDepth = 2 And bMutex = True Then
+                                If iMutexCount = 2 And bMutex = True Then
                                     ' The text is converted to Integer implicitly; non-numeric text
                                     ' throws and lands in the Catch, which resets the day to 0 and
                                     ' marks the file absent.
