@@ -24,10 +24,10 @@ Partial Class frmMain
         'if #1 = #2 / or rapv_autoinc_key notin (select req_autoinc_key from req_queue where rque_level = -1), requisition is ready for conversion
         '##### REQUISITIONS ARE CURRENTLY RESTRICTED TO CURRENT FISCAL YEAR! #####
 
-        Dim RecCount As Integer = Nothing
+        Dim RecCount As Integer
         Dim SSQL As String
         Dim sqlCmd As SqlCommand = Nothing
-        Dim m_Dt As DataTable = Nothing
+        Dim dt As DataTable
         Const SSQL_SELECT As String = "SELECT 0, req_num, user_fullname, req_datetime, q.req_autoinc_key FROM Req_Approver AS a, Req_Queue AS q, " &
                                       "Req_Info AS r, User_Info AS u " &
                                       "WHERE q.req_autoinc_key = r.req_autoinc_key AND q.rapv_autoinc_key = a.rapv_autoinc_key AND r.user_autoinc_key = u.user_autoinc_key " &
@@ -80,11 +80,11 @@ Partial Class frmMain
                 ' Fill opens the closed connection itself and leaves it closed afterward, so no
                 ' explicit Open is needed.
                 Dim da As New SqlClient.SqlDataAdapter(sqlCmd)
-                m_Dt = New DataTable("Requisitions")
-                da.Fill(m_Dt)
+                dt = New DataTable("Requisitions")
+                da.Fill(dt)
 
                 'reset visibility of approver area on menu
-                If m_Dt.Rows.Count < 1 Then
+                If dt.Rows.Count < 1 Then
                     PanelApprovers.Visible = False
                     ' Exit Sub inside the Try still runs the Finally block, so the command is
                     ' disposed and the connection closed.
@@ -116,8 +116,8 @@ Partial Class frmMain
                     .Redraw = False
                     ' Binding rebuilds the grid's columns, so the headings, formats and widths
                     ' must be set after this line.
-                    .DataSource = m_Dt
-                    RecCount = m_Dt.Rows.Count
+                    .DataSource = dt
+                    RecCount = dt.Rows.Count
                     .SetData(0, 1, "Requisition")
                     .SetData(0, 2, "Submitted By")
                     .SetData(0, 3, "Issued")
@@ -168,8 +168,8 @@ Partial Class frmMain
         'notes: 
         '1. requisitions are locked by fiscal year
         '2. conversion to an invoice is allowed by school, not fiscal year
-        Dim CountSubmitter1 As Integer = Nothing
-        Dim CountSubmitter2 As Integer = Nothing
+        Dim CountSubmitter1 As Integer
+        Dim CountSubmitter2 As Integer
 
         Try
 
@@ -290,17 +290,17 @@ Partial Class frmMain
         Try
             ' Both keys are cleared first, so a failed or empty lookup leaves the user as a
             ' non-approver.
-            ConverterKey = Nothing
-            ReviewerKey = Nothing
+            ConverterKey = 0
+            ReviewerKey = 0
             SSQL = "SELECT ISNULL(rapv_autoinc_key, 0), rapv_type FROM Req_Approver WHERE user_autoinc_key = @p1"
             cn = New SqlClient.SqlConnection(ConnectionString)
             Dim sqlCmd As New SqlClient.SqlCommand(SSQL, cn)
             sqlCmd.Parameters.AddWithValue("@p1", UserKey)
             Dim da As New SqlClient.SqlDataAdapter(sqlCmd)
-            Dim m_Dt As New DataTable("Approvers")
-            da.Fill(m_Dt)
+            Dim dt As New DataTable("Approvers")
+            da.Fill(dt)
 
-            With m_Dt
+            With dt
                 ' Only exactly one approver row sets a key. Zero rows or duplicate rows leave both
                 ' keys at 0, so the user is treated as a submitter.
                 If .Rows.Count = 1 Then
@@ -357,11 +357,11 @@ Partial Class frmMain
 
         'determine if year end / main menu items
         With Authorization.AppliedDate
-            Dim ypos = (.Day)
+            Dim appliedDay = .Day
             ' Only 30 June locks the menus for year end. On 1 to 29 June neither branch runs, so
             ' the close-out items keep whatever state they already had.
             If (.Month = 6) Then
-                If (ypos = 30) Then
+                If (appliedDay = 30) Then
                     MonthlyCloseOutToolStripMenuItem.Enabled = False
                     YearlyCloseOutToolStripMenuItem.Visible = True
 
