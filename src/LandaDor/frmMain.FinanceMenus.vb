@@ -128,9 +128,7 @@ Partial Friend Class frmMain
             Me.Cursor = Cursors.WaitCursor
             ' The key comes from the signed-in user's Authorization, so this screen only ever
             ' changes the current user's password.
-            Dim intKey As Integer = Authorization.Privilege.UserKey
-            Dim strName As String = Authorization.Privilege.UserFullName
-            frm = New AF_Users.frmChangePassword(Authorization, intKey)
+            frm = New AF_Users.frmChangePassword(Authorization, Authorization.Privilege.UserKey)
             Try
                 frm.ShowDialog()
 
