@@ -245,11 +245,10 @@ Public Module Main
         ''----------------------------------------------------------------------------------------------
         ''Main(B)-Check for the Datahost.xml file
         ''----------------------------------------------------------------------------------------------
-        Dim exitProgram As Boolean = HostFileAvailable()
+        Dim hostFileFound As Boolean = HostFileAvailable()
 
-        ' exitProgram is True when the host file exists. Without it, the initial setup form is
-        ' shown and the application then ends.
-        If Not exitProgram Then
+        ' Without the host file, the initial setup form is shown and the application then ends.
+        If Not hostFileFound Then
             Using startupSetup As New frmInitialStartup
                 Try
                     WriteLogEntry(My.Resources.MainModule, MCONTROL, "Main()", "Startup screen executed. Host file not found.")
@@ -263,7 +262,7 @@ Public Module Main
             End Using
         End If
 
-        If Not exitProgram Then
+        If Not hostFileFound Then
             WriteLogEntry(My.Resources.MainModule, MCONTROL, "Main()", "Application now exiting after startup initiated.")
             Exit Sub
         End If
