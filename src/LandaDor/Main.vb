@@ -405,7 +405,7 @@ Public Module Main
     ''' <summary>
     '''   With replicas of the application being installed, the main application startup can update the clients with the latest
     ''' inventory of library and other files. During login, the libraries can ensure common release versioning between the master
-    ''' installed on a "dead drop" application server and the clientOnClick version of the auto update application. 
+    ''' installed on a "dead drop" application server and the ClickOnce version of the auto update application. 
     ''' </summary>
     ''' <returns>True if an update is available otherwise false</returns>
     Private Function UpdateAvailable() As Boolean
