@@ -356,7 +356,7 @@ Namespace LandaDor
       Dim iExecuteOffSite As Integer
       Dim iExecuteYearly As Integer
 
-      TickCount += +1
+      TickCount += 1
 
       Using Cn As New SqlConnection(ConnectionString)
 
@@ -414,7 +414,7 @@ Namespace LandaDor
       Dim iComplete As Integer
       Dim iNewPercent As Integer
 
-      TickCount += +1
+      TickCount += 1
 
       Using Cn As New SqlConnection(ConnectionStringService)
 
