@@ -515,7 +515,7 @@ Namespace LandaDor
 
       BackupValue = eBackupType
       ServiceBackupComment = BackupComment
-      If RequestID = 0 Then RequestID = RequestIDs.WorkstationBackup
+      If RequestID = RequestIDs.None Then RequestID = RequestIDs.WorkstationBackup
 
       If eBackupType = BackupType.Offsite Then TimeOutSeconds = 300
       TickCount = 0
