@@ -146,7 +146,7 @@ Namespace LandaDor
       Dim iBackupOffSite As Integer
       Dim iBackupYearly As Integer
       Dim iCount As Integer
-      Dim p1 As Int32
+      Dim iRequestKey As Int32
 
       If BackupValue = BackupType.Daily Then iBackupDaily = 1
       If BackupValue = BackupType.Monthly Then iBackupMonthly = 1
@@ -202,12 +202,12 @@ Namespace LandaDor
             Cm.Parameters.AddWithValue("@p3", GlobalCatalogKey)
             ' On an empty table ExecuteScalar returns Nothing and CInt turns it into 0, which
             ' selects the INSERT below.
-            p1 = CInt(Cm.ExecuteScalar)
+            iRequestKey = CInt(Cm.ExecuteScalar)
           End Using
 
-          WriteLogEntry(My.Resources.BackupListener, MCONTROL, "InitiateGlobal()", String.Format("Global Request Table Key = {0}.", p1.ToString))
+          WriteLogEntry(My.Resources.BackupListener, MCONTROL, "InitiateGlobal()", String.Format("Global Request Table Key = {0}.", iRequestKey.ToString))
 
-          If p1 = 0 Then
+          If iRequestKey = 0 Then
             SSQL = "INSERT INTO Eds_Requests (eds_autoinc_key, schi_id_num, schi_site_id, edrq_execute_daily, edrq_execute_monthly, edrq_execute_nightly, edrq_execute_offsite, edrq_execute_yearly) VALUES (@p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)"
           Else
             SSQL = "UPDATE Eds_Requests SET eds_autoinc_key = @p1, schi_id_num = @p2, schi_site_id = @p3, edrq_execute_daily = @p4, edrq_execute_monthly = @p5, edrq_execute_nightly = @p6, edrq_execute_offsite = @p7, edrq_execute_yearly = @p8, edrq_transdate = getdate() WHERE edrq_autoinc_key = @p9"
@@ -223,13 +223,13 @@ Namespace LandaDor
             Cm.Parameters.AddWithValue("@p6", iBackupNightly)
             Cm.Parameters.AddWithValue("@p7", iBackupOffSite)
             Cm.Parameters.AddWithValue("@p8", iBackupYearly)
-            Cm.Parameters.AddWithValue("@p9", p1)
+            Cm.Parameters.AddWithValue("@p9", iRequestKey)
             Cm.ExecuteNonQuery()
           End Using
 
         End Using
 
-        WriteLogEntry(My.Resources.BackupListener, MCONTROL, "InitiateGlobal()", String.Format("Global Request Table Updated On Key = {0}.", p1.ToString))
+        WriteLogEntry(My.Resources.BackupListener, MCONTROL, "InitiateGlobal()", String.Format("Global Request Table Updated On Key = {0}.", iRequestKey.ToString))
 
         Return True
 
