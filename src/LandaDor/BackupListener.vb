@@ -584,7 +584,7 @@ Namespace LandaDor
     End Property
 
 
-    Public ReadOnly Property CompletePercent() As Boolean
+    Public ReadOnly Property IsComplete() As Boolean
       Get
         Return p_Completed
       End Get
