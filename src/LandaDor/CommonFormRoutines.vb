@@ -34,10 +34,10 @@ Namespace LandaDor
         ''' example, width 700 to 1050 gives 1.5, so X 100 becomes 150 and width 112 becomes 168.
         ''' Fonts follow the height ratio only.
         ''' </summary>
-        Public Shared Sub ResizeControlList(currentSize As Form, originalSize As Rectangle, controlList As List(Of ControlItem))
-            Dim ratio_width As Single = CType(currentSize.Width, Single) / CType(originalSize.Width, Single)
-            Dim ratio_height As Single = CType(currentSize.Height, Single) / CType(originalSize.Height, Single)
-            currentSize.SuspendLayout()
+        Public Shared Sub ResizeControlList(resizedForm As Form, originalSize As Rectangle, controlList As List(Of ControlItem))
+            Dim ratio_width As Single = CType(resizedForm.Width, Single) / CType(originalSize.Width, Single)
+            Dim ratio_height As Single = CType(resizedForm.Height, Single) / CType(originalSize.Height, Single)
+            resizedForm.SuspendLayout()
             For Each controlEntry As ControlItem In controlList
                 Try
                     Dim target_x As Integer = CInt(controlEntry.ControlLocationOriginal.X * ratio_width)
@@ -58,7 +58,7 @@ Namespace LandaDor
                 Catch ex As Exception
                 End Try
             Next
-            currentSize.ResumeLayout()
+            resizedForm.ResumeLayout()
             Application.DoEvents()
         End Sub
 
