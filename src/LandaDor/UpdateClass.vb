@@ -189,9 +189,9 @@ Public Class UpdateClass
 
     Private Function ApplySQLScript(scriptPath As String) As Boolean
         Dim scriptStr As String
-        Dim scriptDateStr As DateTime
+        Dim scriptDate As DateTime
 
-        scriptDateStr = File.GetCreationTime(scriptPath)
+        scriptDate = File.GetCreationTime(scriptPath)
 
         Try
             Dim sr As New StreamReader(scriptPath)
@@ -201,7 +201,7 @@ Public Class UpdateClass
             Dim result = ApplyQuery(scriptStr)
 
             If result Then
-                UpdateSystemScriptTime(scriptDateStr)
+                UpdateSystemScriptTime(scriptDate)
             End If
 
             Return result
