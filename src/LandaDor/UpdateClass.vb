@@ -225,10 +225,10 @@ Public Class UpdateClass
 
             Return True
 
-        Catch sql As SqlException
-            WriteLogEntry(parentModule, className, "ApplyQuery", sql.Message)
+        Catch sqlEx As SqlException
+            WriteLogEntry(parentModule, className, "ApplyQuery", sqlEx.Message)
             WriteLogEntry(parentModule, className, "ApplyQuery-Query:", queryString)
-            Throw New ArgumentException("MESSAGE: " & sql.Message & " ERROR NUMBER: " & sql.Number)
+            Throw New ArgumentException("MESSAGE: " & sqlEx.Message & " ERROR NUMBER: " & sqlEx.Number)
         Catch ex As Exception
             WriteLogEntry(parentModule, className, "ApplyQuery(c)", ex.Message)
             Throw
