@@ -157,13 +157,11 @@ Public Class UpdateClass
                 If SiteNumberInt <> 50 Then
                     ' The site number must end where the pattern's * begins, so site 1 takes no script of site 12.
                     If Not Char.IsDigit(scriptName, fileName.Length - 5) Then
-                        Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
-                        finalList.Add(fullFilePath)
+                        finalList.Add(Path.Combine(Authorization.ApplicationPath, scriptName))
                     End If
                 Else
                     If Not scriptName.Contains("Site") Then
-                        Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
-                        finalList.Add(fullFilePath)
+                        finalList.Add(Path.Combine(Authorization.ApplicationPath, scriptName))
                     End If
                 End If
             Next
