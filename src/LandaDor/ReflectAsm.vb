@@ -63,7 +63,7 @@ Class ReflectAsm
                     ''Get information about each specific referenced assembly
                     ''Uses the System.Reflection.AssemblyName class. The AssemblyName object
                     ''is serialized in the assembly manifest and surfaced via the UI in the References folder
-                    ''or by grabbing the arrayList upon calling Me.GetReferencedAssemblies on this assembly
+                    ''or by grabbing the array returned by asmMain.GetReferencedAssemblies on this assembly
                     ''
                     .Items.Add("* " & asmName.Name)
                     ' Each referenced assembly adds four lines: name, version, full name and a
