@@ -157,13 +157,11 @@ Public Class UpdateClass
                 If SiteNumberInt <> 50 Then
                     ' The site number must end where the pattern's * begins, so site 1 takes no script of site 12.
                     If Not Char.IsDigit(scriptName, fileName.Length - 5) Then
-                        Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
-                        finalList.Add(fullFilePath)
+                        finalList.Add(Path.Combine(Authorization.ApplicationPath, scriptName))
                     End If
                 Else
                     If Not scriptName.Contains("Site") Then
-                        Dim fullFilePath As String = Path.Combine(Authorization.ApplicationPath, scriptName)
-                        finalList.Add(fullFilePath)
+                        finalList.Add(Path.Combine(Authorization.ApplicationPath, scriptName))
                     End If
                 End If
             Next
@@ -189,9 +187,9 @@ Public Class UpdateClass
 
     Private Function ApplySQLScript(scriptPath As String) As Boolean
         Dim scriptStr As String
-        Dim scriptDateStr As DateTime
+        Dim scriptDate As DateTime
 
-        scriptDateStr = File.GetCreationTime(scriptPath)
+        scriptDate = File.GetCreationTime(scriptPath)
 
         Try
             Dim sr As New StreamReader(scriptPath)
@@ -201,7 +199,7 @@ Public Class UpdateClass
             Dim result = ApplyQuery(scriptStr)
 
             If result Then
-                UpdateSystemScriptTime(scriptDateStr)
+                UpdateSystemScriptTime(scriptDate)
             End If
 
             Return result
@@ -225,10 +223,10 @@ Public Class UpdateClass
 
             Return True
 
-        Catch sql As SqlException
-            WriteLogEntry(parentModule, className, "ApplyQuery", sql.Message)
+        Catch sqlEx As SqlException
+            WriteLogEntry(parentModule, className, "ApplyQuery", sqlEx.Message)
             WriteLogEntry(parentModule, className, "ApplyQuery-Query:", queryString)
-            Throw New ArgumentException("MESSAGE: " & sql.Message & " ERROR NUMBER: " & sql.Number)
+            Throw New ArgumentException("MESSAGE: " & sqlEx.Message & " ERROR NUMBER: " & sqlEx.Number)
         Catch ex As Exception
             WriteLogEntry(parentModule, className, "ApplyQuery(c)", ex.Message)
             Throw
