@@ -79,16 +79,13 @@ Public Class frmInitialStartup
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
 
-        Dim strTemp As String
-
         ' All pages are hidden first and each branch shows exactly one. The validation exit below
         ' must show page 2 again, or the form would be left empty.
         GrpPage1.Visible = False
         GrpPage2.Visible = False
         GrpPage3.Visible = False
 
-        strTemp = Page
-        Select Case strTemp
+        Select Case Page
             Case "1"
 
                 ' A local database prefills the server with this machine's name. Otherwise the
@@ -149,8 +146,6 @@ Public Class frmInitialStartup
 
     Private Sub btnPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrevious.Click
 
-        Dim strTemp As String
-
         GrpPage1.Visible = False
         GrpPage2.Visible = False
         GrpPage3.Visible = False
@@ -158,9 +153,7 @@ Public Class frmInitialStartup
         ' Finish is usable only on page 3, so any backward step disables it.
         btnFinish.Enabled = False
 
-        strTemp = Page
-
-        Select Case strTemp
+        Select Case Page
             Case "1"
                 'do nothing - can't go back from first page
 
