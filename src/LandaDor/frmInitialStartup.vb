@@ -353,10 +353,10 @@ Public Class frmInitialStartup
 
     Friend Function WriteXMLConfiguration() As Boolean
 
-        Dim strVersion As String = ""
-        Dim strOS As String = ""
-        Dim bolFullTrust As Boolean = False
-        Dim bol64bit As Boolean = False
+        Dim strVersion As String
+        Dim strOS As String
+        Dim bolFullTrust As Boolean
+        Dim bol64bit As Boolean
         Dim datadictionary As XmlTextWriter    'Data dictionary for EDS configurations
 
         strVersion = "N/A"
