@@ -39,7 +39,7 @@ Public Class frmViewUpdates
         style1.BackColor = Color.FromArgb(235, 235, 235)
         style2.BackColor = Color.Red
         style2.ForeColor = Color.White
-        Dim lo As Integer
+        Dim notAppliedCount As Integer
         Dim msg As String
 
         With GridWrk
@@ -99,7 +99,7 @@ Public Class frmViewUpdates
                     msg = CStr(.GetData(row, 5)) & "  ***NOT APPLIED***"
                     .Rows(row).Style = style2
                     .SetData(row, 5, msg)
-                    lo += 1
+                    notAppliedCount += 1
                 End If
             Next
 
@@ -108,7 +108,7 @@ Public Class frmViewUpdates
         End With
 
         ' The warning shows only if at least one row was flagged.
-        If lo > 0 Then
+        If notAppliedCount > 0 Then
             lblError.Visible = True
         End If
     End Sub
@@ -134,8 +134,6 @@ Public Class frmViewUpdates
                 End Using
             End Using
         End Using
-
-        Return
     End Sub
 
     Private Sub frmViewUpdates_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
