@@ -24,15 +24,15 @@ Public Class frmAssemblies
     Private Sub FormatGrid()
 
         ' Define the styles we need for the grid layout and formatting
-        Dim st3 As CellStyle = GridAssembly.Styles.Add("Style1")
-        Dim st4 As CellStyle = GridAssembly.Styles.Add("Style2")
+        Dim stLeft As CellStyle = GridAssembly.Styles.Add("Style1")
+        Dim stCenter As CellStyle = GridAssembly.Styles.Add("Style2")
 
-        With st3
+        With stLeft
             .Font = New Font("Segoe UI", 12, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
             .TextAlign = TextAlignEnum.LeftCenter
         End With
 
-        st4.TextAlign = TextAlignEnum.CenterCenter
+        stCenter.TextAlign = TextAlignEnum.CenterCenter
 
         With GridAssembly
             .Redraw = False
@@ -55,16 +55,16 @@ Public Class frmAssemblies
 
             .Cols(2).TextAlign = TextAlignEnum.CenterCenter
 
-            .Cols(0).Style = st3
-            .Cols(3).Style = st3
+            .Cols(0).Style = stLeft
+            .Cols(3).Style = stLeft
 
             .Cols(0).Width = 360
             .Cols(1).Width = 155
             .Cols(2).Width = 175
             .Cols(3).Width = 1000
 
-            .SetCellStyle(0, 1, st4)
-            .SetCellStyle(0, 2, st4)
+            .SetCellStyle(0, 1, stCenter)
+            .SetCellStyle(0, 2, stCenter)
 
             .Redraw = True
 
@@ -83,11 +83,11 @@ Public Class frmAssemblies
         Dim FileDateString, FileName, FileFullPath As String
         Dim FileFullVersion As String
 
-        Dim stNormal As CellStyle = GridAssembly.Styles.Add("Executables")
-        Dim stNormal2 As CellStyle = GridAssembly.Styles.Add("Assemblies")
+        Dim stExecutables As CellStyle = GridAssembly.Styles.Add("Executables")
+        Dim stAssemblies As CellStyle = GridAssembly.Styles.Add("Assemblies")
 
-        stNormal.BackColor = Color.AliceBlue
-        stNormal2.BackColor = Color.Azure
+        stExecutables.BackColor = Color.AliceBlue
+        stAssemblies.BackColor = Color.Azure
 
         Try
 
@@ -120,7 +120,7 @@ Public Class frmAssemblies
 
                 ' Executables are shaded AliceBlue and DLLs Azure, so the two groups can be told
                 ' apart.
-                GridAssembly.Rows(counter).Style = stNormal
+                GridAssembly.Rows(counter).Style = stExecutables
 
             Next f
 
@@ -155,7 +155,7 @@ Public Class frmAssemblies
                 GridAssembly.SetData(counter, 2, FileDateString)
                 GridAssembly.SetData(counter, 3, Space(1) & FileFullPath)
 
-                GridAssembly.Rows(counter).Style = stNormal2
+                GridAssembly.Rows(counter).Style = stAssemblies
 
             Next f
 
