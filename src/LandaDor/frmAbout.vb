@@ -28,8 +28,7 @@ Friend Class frmAbout
         Dim dtBackup As Date
         Dim strSqlVer As String = ""
 
-        Dim strComputerName As String = My.Computer.Name
-        Console.WriteLine(strComputerName)
+        Console.WriteLine(My.Computer.Name)
 
         Dim strMenuVer As String = My.Application.Info.Version.ToString()
 
