@@ -20,7 +20,6 @@ Public Class frmSQLServerAdministrator
 
     Private Sub btnSelectString_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectString.Click
         Dim ptClick As New Point
-        Dim ptCxt As Point
 
         With ptClick
             ' This is the bottom-right corner of the button in form coordinates, matching Show(Me,
@@ -29,9 +28,8 @@ Public Class frmSQLServerAdministrator
             .X = btnSelectString.Location.X + btnSelectString.Width
         End With
 
-        ' this calculates the location of the ContextMenu so it can be tied to the button
-        ptCxt = ptClick
-        ContextMenu1.Show(Me, ptCxt)
+        ' The ContextMenu opens at that point, so it appears tied to the button.
+        ContextMenu1.Show(Me, ptClick)
     End Sub
 
     Private Sub ctxDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ctxDelete.Click
@@ -194,7 +192,6 @@ Public Class frmSQLServerAdministrator
                 lblProgressVendors.Text = ""
                 lblProgressVendors.Visible = True
 
-                myVendors = New List(Of VendorImport)
                 myVendors = GetVendorsFromVendorCSV(FilePath)
                 lblProgressVendors.Text = ""
                 For Each vendor In myVendors
