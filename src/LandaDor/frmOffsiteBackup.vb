@@ -88,7 +88,7 @@ Public Class frmOffsiteBackup
 
 	Private Sub Listener_ProgressChanged(sender As Object, e As ThreshHoldEventArgs)
 		Console.WriteLine($"Form.ProgressChanged: Event fired with Percent = {e.Percent} at > " & Now.ToString)
-		' Routes listener progress through the worker so the handler below runs on the UI thread.
+		' Routes listener progress through the worker so the ProgressChanged handler above runs on the UI thread.
 		' This needs WorkerReportsProgress set first.
 		BackgroundWorker1.ReportProgress(e.Percent)
 	End Sub
