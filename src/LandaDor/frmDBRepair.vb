@@ -78,10 +78,9 @@ Public Class frmDBRepair
         Dim cmd As New SqlCommand(Sql, Me.cn)
         Try
             Me.cn.Open()
-            Dim numrowsupdated As Int32 = cmd.ExecuteNonQuery()
             ' ExecuteNonQuery returns zero or more rows affected, so Flag is True whenever the
             ' statement completes; a failure surfaces only as an exception.
-            If numrowsupdated >= 0 Then
+            If cmd.ExecuteNonQuery() >= 0 Then
                 Flag = True
             End If
         Catch ex As Exception
@@ -104,8 +103,7 @@ Public Class frmDBRepair
         Dim cmd As New SqlCommand(Sql, Me.cn)
         Try
             Me.cn.Open()
-            Dim numrowsupdated As Int32 = cmd.ExecuteNonQuery()
-            If numrowsupdated >= 0 Then
+            If cmd.ExecuteNonQuery() >= 0 Then
                 Flag = True
             End If
         Catch ex As Exception
