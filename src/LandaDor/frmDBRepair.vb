@@ -54,7 +54,7 @@ Public Class frmDBRepair
                             MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
             Me.FixAdjustmentBankChargeSigns()
             Me.FixZeroAdjustmentsFromBalanceForward()
-            Me.FixPostdatedReceipts()
+            Me.FixUnpostedReceipts()
             If Me.FixYtdEncumbered() Then
                 MsgBox("Repair was successful...", MsgBoxStyle.Information, Me._msgtitle)
                 Me.Dispose()
@@ -119,14 +119,14 @@ Public Class frmDBRepair
     ''' Posts receipt detail lines whose receipt is not marked posted and whose applied month equals
     ''' CurrentMonth. Only the month is compared, so a March receipt of any year matches month 3.
     ''' </summary>
-    Private Function FixPostdatedReceipts() As Boolean
+    Private Function FixUnpostedReceipts() As Boolean
         Dim Flag As Boolean
         Dim Sql As String
         Dim Receiptdetail As SqlDataAdapter
         Dim cmd As SqlCommand
         Dim Dt As DataTable
 
-        'Generate receipts which appear complete but remained unposted
+        'Read the receipt lines which appear complete but remained unposted
         Sql = "SELECT rd.bank_acct_num, rd.rcpt_fisyr, rd.rcpt_num, rd.rcdt_amount, rd.af_acct_num, rd.as_acct_num, ri.rcpt_applied_date " & _
                 "FROM receipt_info AS ri, receipt_detl AS rd " & _
                 "WHERE ri.bank_acct_num = rd.bank_acct_num " & _
