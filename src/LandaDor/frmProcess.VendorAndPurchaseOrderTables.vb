@@ -449,11 +449,11 @@ Partial Public Class frmProcess
 
         Dim DetailKey As Integer
         Dim ctr As Integer
-        Dim ctr2 As Integer
-        Dim ctr3 As Integer
+        Dim NextKey As Integer
+        Dim PartnerKey As Integer
         Dim Qty As Integer
         Dim Amount As Decimal
-        Dim amt As Decimal
+        Dim UnitPrice As Decimal
         Dim Bank As String
         Dim Acct As String
         Dim Actv As String
@@ -525,7 +525,7 @@ Partial Public Class frmProcess
                     DetailKey = Detail_row.Item(0)
                     DetailStatus = Detail_row.Item(1)
                     Qty = Detail_row.Item(2)
-                    amt = Detail_row.Item(3)
+                    UnitPrice = Detail_row.Item(3)
                     Amount = Detail_row.Item(4)
                     Acct = Detail_row.Item(5)
                     Actv = Detail_row.Item(7)
@@ -537,14 +537,14 @@ Partial Public Class frmProcess
                     Else
                         ' Only status 'D' lines are examined, and lines already at a zero price
                         ' are left alone.
-                        If DetailStatus = "D" And amt <> 0 Then
+                        If DetailStatus = "D" And UnitPrice <> 0 Then
                             Try
                                 ' Only the very next key is tried. A reversing line with any other
                                 ' key does not count as a partner.
-                                ctr2 = DetailKey + 1
+                                NextKey = DetailKey + 1
                                 ' The partner carries the opposite sign, so the search uses the
                                 ' negated price.
-                                amt = amt * -1
+                                UnitPrice = UnitPrice * -1
                                 SQL = "SELECT podt_autoinc_key " _
                                     & "FROM purc_detl " _
                                     & "WHERE podt_qty = @p1 " _
@@ -561,19 +561,19 @@ Partial Public Class frmProcess
                                 Original_cmd = New SqlClient.SqlCommand(SQL, cn)
                                 With Original_cmd
                                     .Parameters.AddWithValue("@p1", Qty)
-                                    .Parameters.AddWithValue("@p2", amt)
+                                    .Parameters.AddWithValue("@p2", UnitPrice)
                                     .Parameters.AddWithValue("@p3", Acct)
                                     .Parameters.AddWithValue("@p4", Actv)
                                     .Parameters.AddWithValue("@p5", OcasCode)
                                     .Parameters.AddWithValue("@p6", Bank)
                                     .Parameters.AddWithValue("@p7", fisyr)
                                     .Parameters.AddWithValue("@p8", OrderNo)
-                                    .Parameters.AddWithValue("@p9", ctr2)
+                                    .Parameters.AddWithValue("@p9", NextKey)
                                 End With
                                 cn.Open()
                                 ' When no row matches, ExecuteScalar returns Nothing and CInt
                                 ' turns that into 0, which leads to the price being zeroed.
-                                ctr3 = CInt(Original_cmd.ExecuteScalar)
+                                PartnerKey = CInt(Original_cmd.ExecuteScalar)
                                 Application.DoEvents()
                             Catch ex As Exception
                                 Throw
@@ -581,7 +581,7 @@ Partial Public Class frmProcess
                                 cn.Close()
                                 Original_cmd.Dispose()
                             End Try
-                            If ctr3 = 0 Then
+                            If PartnerKey = 0 Then
                                 Try
                                     ' Only this line's unit price changes. Quantity and
                                     ' podt_amount stay as they are.
@@ -606,7 +606,7 @@ Partial Public Class frmProcess
                             ' Skip passes over exactly one following row of Detail_dt. The rows
                             ' arrive in key order, so that row is the matched partner, and skipping
                             ' it keeps the partner from being tested against key + 2.
-                            If ctr3 > 0 Then
+                            If PartnerKey > 0 Then
                                 Skip = True
                             End If
                         End If
