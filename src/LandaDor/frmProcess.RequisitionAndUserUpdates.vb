@@ -30,8 +30,8 @@ Partial Public Class frmProcess
         '   create the new tables needed to support the process
         '   --------------------------------------------------
 
-        Dim nUsers As Integer
-        Dim nFieldCount, nFieldData, nFieldNumber, nFieldValue As Integer
+        Dim nRow As Integer
+        Dim nFieldCount, nUserKey, nAuxRW, nAuxId As Integer
 
         Dim cmd As SqlCommand
         Dim da As SqlDataAdapter
@@ -244,16 +244,16 @@ Partial Public Class frmProcess
             With GridWrk
                 ' The loop starts at 1 to skip the grid's fixed header row. It reads the values
                 ' back out of the bound grid rather than from dt.
-                For nUsers = 1 To .Rows.Count - 1
+                For nRow = 1 To .Rows.Count - 1
 
                     ' GetData returns Object. The implicit conversion to Integer throws if a cell
                     ' holds a DBNull or a value that is not a number.
-                    nFieldData = .GetData(nUsers, 1)            '   permissions-auxiliary key field
-                    nFieldValue = .GetData(nUsers, 2)           '   auxiliary-id auxiliary type key
-                    nFieldNumber = .GetData(nUsers, 3)          '   r/w value
+                    nUserKey = .GetData(nRow, 1)                '   user key
+                    nAuxId = .GetData(nRow, 2)                  '   auxiliary-id auxiliary type key
+                    nAuxRW = .GetData(nRow, 3)                  '   r/w value
 
                     'Update setup tables
-                    Call URequisitionsUpdate(nFieldData, nFieldValue, nFieldNumber)
+                    Call URequisitionsUpdate(nUserKey, nAuxId, nAuxRW)
 
 
                     ' This lets the form repaint between rows, because the loop runs on the UI
