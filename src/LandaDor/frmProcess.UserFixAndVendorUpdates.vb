@@ -24,13 +24,13 @@ Partial Public Class frmProcess
         ' Only users who have old permission rows and no row at all in upermissions are loaded, so
         ' a rerun skips anyone who already got at least one row.
         Dim tcommand As String = "SELECT * FROM user_info AS u, user_permissions AS p WHERE u.user_autoinc_key = p.user_autoinc_key AND u.user_autoinc_key NOT IN (SELECT user_autoinc_key FROM upermissions) ORDER BY u.user_autoinc_key"
-        Dim talter As SqlCommand
+        Dim tcmd As SqlCommand
         Dim dt As DataTable
         Dim perm110, perm120, perm130, perm210, perm310, perm330, perm410, perm420, perm510, perm610, perm620, perm630, perm640, perm820, perm910, perm920, perm930, perm940, i, userkey As Integer
         Try
             cn = New SqlConnection(ConnectionString)
-            talter = New SqlCommand(tcommand, cn)
-            Dim da As New SqlDataAdapter(talter)
+            tcmd = New SqlCommand(tcommand, cn)
+            Dim da As New SqlDataAdapter(tcmd)
             dt = New DataTable("oldpermissions")
             da.Fill(dt)
             Me.GridWrk.DataSource = dt
@@ -99,14 +99,14 @@ Partial Public Class frmProcess
                 ' There is no transaction. Users inserted before a failure keep their rows, and
                 ' the rethrow stops the remaining users and the auxiliary pass.
                 Try
-                    talter = New SqlCommand(tcommand, cn)
+                    tcmd = New SqlCommand(tcommand, cn)
                     cn.Open()
-                    talter.ExecuteNonQuery()
+                    tcmd.ExecuteNonQuery()
                 Catch ex As Exception
                     Throw
                 Finally
                     cn.Close()
-                    talter.Dispose()
+                    tcmd.Dispose()
                 End Try
             Next
         End With
@@ -123,14 +123,14 @@ Partial Public Class frmProcess
                 tcommand = tcommand & "INSERT INTO upermissions_auxiliary (user_autoinc_key, aaux_id, paux_rw) VALUES (" & userkey & ", 753, 0); "
                 tcommand = tcommand & "INSERT INTO upermissions_auxiliary (user_autoinc_key, aaux_id, paux_rw) VALUES (" & userkey & ", 761, 0)"
                 Try
-                    talter = New SqlCommand(tcommand, cn)
+                    tcmd = New SqlCommand(tcommand, cn)
                     cn.Open()
-                    talter.ExecuteNonQuery()
+                    tcmd.ExecuteNonQuery()
                 Catch ex As Exception
                     Throw
                 Finally
                     cn.Close()
-                    talter.Dispose()
+                    tcmd.Dispose()
                 End Try
             Next
         End With
@@ -428,12 +428,12 @@ Partial Public Class frmProcess
 
             If dt.Rows.Count > 0 Then
                 Dim i As Integer
-                Dim lnewaudkey As Integer
-                Dim ltempvendorkey As Integer
+                Dim laudkey As Integer
+                Dim lvendorkey As Integer
                 Dim svendnumber As String
                 With dt
                     For i = 0 To .Rows.Count - 1
-                        lnewaudkey = .Rows(i)(0)
+                        laudkey = .Rows(i)(0)
                         svendnumber = .Rows(i)(1)
                         'Look up vendor from vend_number
                         tcommand = "SELECT vend_autoinc_key FROM vend_info WHERE vend_number = @p1"
@@ -448,14 +448,14 @@ Partial Public Class frmProcess
                         ' converts to 0, so the audit row stays unlinked and is picked up again on
                         ' a later run. If several vendors share the number, the first row returned
                         ' is used.
-                        ltempvendorkey = sc.ExecuteScalar
-                        If ltempvendorkey > 0 Then
+                        lvendorkey = sc.ExecuteScalar
+                        If lvendorkey > 0 Then
                             'need to update vaud table
                             tcommand = "UPDATE vend_audit SET vend_autoinc_key = @p1" & _
                                 " WHERE vaud_autoinc_key = @p2"
                             sc = New SqlCommand(tcommand, cn)
-                            sc.Parameters.AddWithValue("@p1", ltempvendorkey)
-                            sc.Parameters.AddWithValue("@p2", lnewaudkey)
+                            sc.Parameters.AddWithValue("@p1", lvendorkey)
+                            sc.Parameters.AddWithValue("@p2", laudkey)
                             If cn.State <> ConnectionState.Open Then
                                 cn.Open()
                             End If
