@@ -37,7 +37,7 @@ Partial Public Class frmProcess
         Dim DTAmt As Decimal
         Dim AFAcct As String
         Dim ASAcct As String
-        Dim LocCode As String
+        Dim OcasCode As String
         Dim FirstTime As Boolean
 
         lblMsg1.Text = "Performing update"
@@ -201,7 +201,7 @@ Partial Public Class frmProcess
                             DTAmt = CDec(.Rows(Y).Item(5))
                             AFAcct = CStr(.Rows(Y).Item(6))
                             ASAcct = CStr(.Rows(Y).Item(7))
-                            LocCode = CStr(.Rows(Y).Item(8))
+                            OcasCode = CStr(.Rows(Y).Item(8))
 
                             ' The insert test comes before the update test on purpose. The update
                             ' branch clears FirstTime, and with the opposite order the first line
@@ -224,7 +224,7 @@ Partial Public Class frmProcess
                                 cmd.Parameters.AddWithValue("@p6", VoidChkRemarks)
                                 cmd.Parameters.AddWithValue("@p7", VoidChkUser)
                                 cmd.Parameters.AddWithValue("@p8", BankAcctNum)
-                                cmd.Parameters.AddWithValue("@p9", LocCode)
+                                cmd.Parameters.AddWithValue("@p9", OcasCode)
                                 cmd.Parameters.AddWithValue("@p10", AFAcct)
                                 cmd.Parameters.AddWithValue("@p11", ASAcct)
                                 cmd.Parameters.AddWithValue("@p12", ChkAIKey)
@@ -244,7 +244,7 @@ Partial Public Class frmProcess
                                 cmd.Parameters.AddWithValue("@p2", DTAmt)
                                 cmd.Parameters.AddWithValue("@p3", AFAcct)
                                 cmd.Parameters.AddWithValue("@p4", ASAcct)
-                                cmd.Parameters.AddWithValue("@p5", LocCode)
+                                cmd.Parameters.AddWithValue("@p5", OcasCode)
                                 cmd.Parameters.AddWithValue("@p6", VoidChkAIKey)
 
                                 If Me.cn.State <> ConnectionState.Open Then Me.cn.Open()
