@@ -62,7 +62,6 @@ Partial Public Class frmProcess
 
         '   ------------------------
         '   record that we have been started
-        '   also cleanup past (other than last) executions
         '   ------------------------
         Call SetStartProcess()
 
@@ -270,7 +269,7 @@ Partial Public Class frmProcess
         End Try
 
         '   ------------------------
-        '   remind user things ended and reset cursor appropriately
+        '   remind user things ended
         '   ------------------------
         Try
             ' This is reached only when every earlier block succeeded. Any exception rethrown
@@ -326,14 +325,13 @@ Partial Public Class frmProcess
 
         '   ------------------------
         '   record that we have been started
-        '   also cleanup past (other than last) executions
         '   ------------------------
         Call SetStartProcess()
 
         '   ------------------------
         '   perform migration
         '   ------------------------
-        '   initalize the purchase and requistions
+        '   initialize the account and subaccount requisitions
         Try
             ' Both totals are zeroed first so that an account or subaccount with no requisitions
             ' in this fiscal year ends at 0 rather than keeping an older total.
@@ -351,7 +349,7 @@ Partial Public Class frmProcess
             cn.Close()
         End Try
 
-        '   Update the Account and SubAccounts with the earnings values
+        '   Update the Account and SubAccounts with the requisition totals
         Try
 
             ' Only requisitions whose header year equals FiscalYear are totalled. RQDT_AMOUNT is
@@ -439,7 +437,7 @@ Partial Public Class frmProcess
         End Try
 
         '   ------------------------
-        '   remind user things ended and reset cursor appropriately
+        '   remind user things ended
         '   ------------------------
         Try
             Call SetTerminateProcess()
@@ -458,7 +456,7 @@ Partial Public Class frmProcess
     Private Function DoRequisitionYTDHistory_20130807(ByVal eversionnumber As String) As Boolean
 
         '   --------------------------------------------------
-        '   create the new tables needed to support the process
+        '   add the new column needed to support the process
         '   --------------------------------------------------
 
         Dim cmd As SqlCommand
@@ -485,14 +483,12 @@ Partial Public Class frmProcess
 
         '   ------------------------
         '   record that we have been started
-        '   also cleanup past (other than last) executions
         '   ------------------------
         Call SetStartProcess()
 
         '   ------------------------
         '   perform updates - add ahst_ytd_requistion to acct_history
         '   ------------------------
-        '   create tables
         Try
             sSQL = "ALTER TABLE ACCT_HISTORY ADD AHST_YTD_REQUISITION decimal (13,2) not null default 0"
 
@@ -509,7 +505,7 @@ Partial Public Class frmProcess
         End Try
 
         '   ------------------------
-        '   remind user things ended and reset cursor appropriately
+        '   remind user things ended
         '   ------------------------
         Try
             Call SetTerminateProcess()
@@ -532,7 +528,7 @@ Partial Public Class frmProcess
         ' parameters
         ' euserkey          - key value used to identify User - user key
         ' eauxvalue         - permissions auxiliary code to be translated
-        ' epauxvalue        - permissions auxiliary type for translation
+        ' epauxvalue        - permissions auxiliary r/w value
 
         Dim sSQL As String, strUpdate As String
 
@@ -699,14 +695,14 @@ Partial Public Class frmProcess
     End Function
 
     ''' <summary>
-    ''' This step uses the cn field left by an earlier step rather than creating a new one, so a
-    ''' connection must already be assigned before it runs. A closed SqlConnection can be reopened.
+    ''' This step uses the cn field that SetStartProcess assigned rather than creating a new one.
+    ''' A closed SqlConnection can be reopened.
     ''' </summary>
     Private Sub DoUserAccount_20140210(ByVal eVersionNumber As String)
         ' ------------------------------------------------
-        ' the chart of accounts is a new table supported by
-        ' creating the new table and updating all the department
-        ' information contained in the RFI field
+        ' the user accounts are a new table supported by
+        ' creating the new table and turning the new user
+        ' account switch on for all active users
         ' ------------------------------------------------
 
         Dim cmd As SqlCommand
@@ -732,7 +728,6 @@ Partial Public Class frmProcess
 
         '   ------------------------
         '   record that we have been started
-        '   also cleanup past (other than last) executions
         '   ------------------------
         Call SetStartProcess()
 
@@ -784,7 +779,7 @@ Partial Public Class frmProcess
         End Try
 
         '   ------------------------
-        '   remind user things ended and reset cursor appropriately
+        '   remind user things ended
         '   ------------------------
         Try
             Call SetTerminateProcess()
@@ -824,7 +819,6 @@ Partial Public Class frmProcess
 
         '   ------------------------
         '   record that we have been started
-        '   also cleanup past (other than last) executions
         '   ------------------------
         Call SetStartProcess()
 
@@ -885,7 +879,7 @@ Partial Public Class frmProcess
         End Try
 
         '   ------------------------
-        '   remind user things ended and reset cursor appropriately
+        '   remind user things ended
         '   ------------------------
         Try
             Call SetTerminateProcess()
@@ -915,14 +909,13 @@ Partial Public Class frmProcess
         System.Threading.Thread.Sleep(1000)
 
         '   -------------------
-        '   startup information for PROCESSLOG table
+        '   startup information for System_Updates table
         '   -------------------
         ProcessName = "CREATE USER REGISTRY TABLE"
         VersionNumber = eVersionNumber
 
         '   ------------------------
-        '   record that we have been started in PROCESSLOG table
-        '   also cleanup past (other than last) executions
+        '   record that we have been started in System_Updates table
         '   ------------------------
         Call SetStartProcess()
 
@@ -970,7 +963,7 @@ Partial Public Class frmProcess
 
 
         ' ------------------------
-        ' Inform user things have ended and reset cursor appropriately
+        ' Inform user things have ended
         ' ------------------------
         Try
             Call SetTerminateProcess()
