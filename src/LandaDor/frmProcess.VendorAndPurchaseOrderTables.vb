@@ -7,7 +7,7 @@ Partial Public Class frmProcess
 
 #End Region
 
-#Region "Create Accounts"
+#Region "Vendor, Purchase Order, Receipt and Report Tables"
 
     Private Function DoAlterPurchaseOrderShipping(ByVal eversionnumber As String) As Boolean
 
