@@ -685,12 +685,12 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' iMutexCount counts Mutex start tags and never decreases, so only text read directly after the
+    ''' iDepth counts Mutex start tags and never decreases, so only text read directly after the
     ''' second Mutex element is taken. Later Mutex elements push the count past 2 and are ignored,
     ''' and any other element clears bMutex.
     ''' </summary>
-    Private Sub ReadLastUpdateDay()
-        Dim iMutexCount As Integer
+    Private Sub ReadUnixUpdate()
+        Dim iDepth As Integer
         Dim bMutex As Boolean
 
         If File.Exists(XMLInteropFilePath) Then
@@ -701,13 +701,13 @@ Partial Friend Class frmMain
                         Select Case xmlTextReader.NodeType
                             Case XmlNodeType.Element
                                 If xmlTextReader.Name = "Mutex" Then
-                                    iMutexCount += 1
+                                    iDepth += 1
                                     bMutex = True
                                 Else
                                     bMutex = False
                                 End If
                             Case XmlNodeType.Text
-                                If iMutexCount = 2 And bMutex = True Then
+                                If iDepth = 2 And bMutex = True Then
                                     ' The text is converted to Integer implicitly; non-numeric text
                                     ' throws and lands in the Catch, which resets the day to 0 and
                                     ' marks the file absent.

@@ -108,7 +108,7 @@ Partial Friend Class frmMain
             GetApproverKey()
 
 			'Read the day of the last update from the Interop.64.xml stamp, to see if an update is needed.
-			ReadLastUpdateDay()
+			ReadUnixUpdate()
 
 			' UserKey must already hold the current user before this call; if no earlier step has
 			' set it, the field default of 0 is passed.
