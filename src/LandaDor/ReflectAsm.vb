@@ -19,7 +19,7 @@ Class ReflectAsm
     ''' Lists the executing assembly's loaded modules, its types and the assemblies it references.
     ''' The list is cleared first, so repeated calls do not accumulate entries.
     ''' </summary>
-    Public Sub GetSomeReflectionInYourLife(ByRef lst As ListBox)
+    Public Sub ListAssemblyDetails(ByRef lst As ListBox)
 
         Try
             ''Get reference to THIS assembly

@@ -255,7 +255,7 @@ Partial Friend Class frmMain
 
         dp = New ReflectAsm
         Try
-            dp.GetSomeReflectionInYourLife(ListBox1)
+            dp.ListAssemblyDetails(ListBox1)
             ' The list box is moved to the form's top-left corner, below the menu, and shown only
             ' after it has been filled. If filling throws, it stays hidden.
             ListBox1.Location = New Point(8, MenuStrip1.Bottom + 8)
